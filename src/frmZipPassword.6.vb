@@ -1,0 +1,4 @@
+Partial Public Class frmZipPassword
+    Inherits System.Windows.Forms.Form
+
+End Class
