@@ -516,7 +516,7 @@ Public Class frmExcel
     ''' <remarks></remarks>
     Private Sub GetSaveFormSetting(ByVal bolGet As eGetSave)
 
-        Dim strRoot As String = pGetPath2NasubyAppExeRoute()
+        Dim strRoot As String = pGetPath2GalratecAppExeRoute()
         Dim intFreeFilNum As Integer
         Dim strFileName As String
         Dim strIn As String
@@ -635,7 +635,7 @@ Public Class frmExcel
     ''' <remarks></remarks>
     Private Sub LogPassword(ByVal strName As String, ByVal strPassword As String, ByVal strFile As String)
 
-        Dim strRoot As String = pGetPath2NasubyAppExeRoute()
+        Dim strRoot As String = pGetPath2GalratecAppExeRoute()
         Dim intFreeFilNum As Integer
         Dim strFileName As String = ""
         Dim strFilePath As String = ""
@@ -665,7 +665,7 @@ Public Class frmExcel
     End Sub
 
     Private Sub LogDelete()
-        Dim strRoot As String = pGetPath2NasubyAppExeRoute()
+        Dim strRoot As String = pGetPath2GalratecAppExeRoute()
         Dim strFileName As String = ""
         Dim strFilePath As String = ""
         Dim strType As String = ""
@@ -701,7 +701,7 @@ Public Class frmExcel
     End Sub
 
     Private Sub CmdLog_Click(sender As Object, e As EventArgs) Handles CmdLog.Click
-        Dim strRoot As String = pGetPath2NasubyAppExeRoute()
+        Dim strRoot As String = pGetPath2GalratecAppExeRoute()
         Dim logText As String = mFILE_LOG
 
         logText = pAdd_PathFile(strRoot, mFILE_LOG)

@@ -1009,7 +1009,7 @@ Public Class frmList
 
     End Sub
     Private Sub GetSaveFormSetting(ByVal bolGet As eGetSave)
-        Dim strRoute As String = pGetPath2NasubyAppExeRoute()
+        Dim strRoute As String = pGetPath2GalratecAppExeRoute()
 
         '------------------------------------------
         Dim iFile As Integer

@@ -20,7 +20,7 @@ Partial Public Class frmZipPassword
     ''' the program associated with .txt files; an existing file is never overwritten.
     ''' </summary>
     Private Sub OpenPasswordComment()
-        Dim strPath As String = pGetPath2NasubyAppExeRoute()
+        Dim strPath As String = pGetPath2GalratecAppExeRoute()
         Dim strMsg As String = ""
         Dim strPasswordFile As String = ""
         strPasswordFile = pAdd_PathFile(strPath, "PasswordComment.txt")

@@ -1,0 +1,21 @@
+'------------------------------------------------------------------------------
+' The start: the Visual Basic application framework with frmZipPassword (its default
+' instance) as the main form.
+'------------------------------------------------------------------------------
+Namespace My
+
+    Partial Friend Class MyApplication
+
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.SaveMySettingsOnExit = True
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.valroNex.frmZipPassword
+        End Sub
+    End Class
+End Namespace
