@@ -102,20 +102,21 @@ Partial Public Class frmZipPassword
         ' The window layout is written first and does not depend on the chosen definition.
         Call pGetSaveFormSetting(eGetSave.eSave, Me, False, False, True, False, False, False, False, False)
 
-        ' The definition names and the extension list are saved even when no definition is
-        ' selected, so an empty selection still keeps them.
-        Call GetSaveZipDefineNm(eGetSave.eSave, True)
-        Call GetSaveFileExtend(eGetSave.eSave, False)
-
         ' The file list and settings are stored per definition, so without a selected name there
         ' is nothing to key them under and both are skipped.
         If IsNull(CmbZipNm.SelectedItem, True) = False Then
             '定義読込時
             Call GetSaveZipFileList(eGetSave.eSave)
             ' This must run while CmbZipNm still holds the selection, which is why it sits inside
-            ' the closing handler rather than after the form is gone.
+            ' the closing handler rather than after the form is gone, and before the names are
+            ' saved sorted, which clears the selection.
             Call GetSaveZipFileSetting(eGetSave.eSave)
         End If
+
+        ' The definition names and the extension list are saved even when no definition is
+        ' selected, so an empty selection still keeps them.
+        Call GetSaveZipDefineNm(eGetSave.eSave, True)
+        Call GetSaveFileExtend(eGetSave.eSave, False)
 
         ' The general form settings are written last, after every per-definition save.
         Call GetSaveFormSetting(eGetSave.eSave)

@@ -23,6 +23,8 @@ Friend Module Harness
         Next
         If File.Exists(OpenLog) Then File.Delete(OpenLog)
         Environment.SetEnvironmentVariable("STUB_OPEN_LOG", OpenLog)
+        ' StartZip leaves the working folder at a zipped folder's parent; the C:\ stand-in lives in AppDir.
+        Directory.SetCurrentDirectory(AppDir)
         valroNex.basvalroNex.pMainFormShow = False
         valroNex.basvalroNex.pImportSetting = False
     End Sub
