@@ -315,9 +315,11 @@ Module basvalroNex
                 cWrite.WriteLine(strDefine + KEY_TXTGROUP + infSet.txtGroup.ToString)
                 cWrite.WriteLine(strDefine + KEY_TXTPREVTIME + infSet.txtPrevTime.ToString)
                 cWrite.WriteLine(strDefine + KEY_CHKSAVEFILELIST + infSet.ChkSaveFileList.ToString)
-                cWrite.Close()
             Catch ex As Exception
                 If bolPutErrorMsg Then MsgBox("Write Error" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "確認")
+            Finally
+                ' Closed on an error too, so the lines written stay and an export can append the next.
+                cWrite.Close()
             End Try
         End If
 

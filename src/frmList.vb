@@ -404,11 +404,10 @@ Public Class frmList
                 pAddListBoxItem(LstDefine.SelectedItems(i), LstImport, True, False, False, False, False, False, True)
             Next i
 
-            ' The loop count is fixed when the loop starts. Each pass removes the first
-            ' still-selected item, so every item copied above is removed.
-            For i = 0 To LstDefine.SelectedItems.Count - 1
-                LstDefine.Items.Remove(LstDefine.SelectedItem)
-            Next i
+            ' Removes from a copy of the selection: Mono's ListBox clears the selection on Remove.
+            For Each objItem In LstDefine.SelectedItems.Cast(Of Object).ToList()
+                LstDefine.Items.Remove(objItem)
+            Next
         End If
 
         mReadData = False
@@ -453,9 +452,9 @@ Public Class frmList
                 pAddListBoxItem(LstImport.SelectedItems(i), LstDefine, True, False, False, False, False, False, True)
             Next i
 
-            For i = 0 To LstImport.SelectedItems.Count - 1
-                LstImport.Items.Remove(LstImport.SelectedItem)
-            Next i
+            For Each objItem In LstImport.SelectedItems.Cast(Of Object).ToList()
+                LstImport.Items.Remove(objItem)
+            Next
         End If
 
         mReadData = False
@@ -738,6 +737,9 @@ Public Class frmList
                 ' one, so a failure on a later row leaves the earlier rows already saved and
                 ' marked 保存済.
                 strMSG2 = pIn2String(objGrid.Item(1, i).Value, False, "", False)  '定義名（キー）
+                ' The last run time has no column: the stored one is kept (the save needs every text).
+                pGetSaveZipName2SettingInfo(strMSG2, eGetSave.eGet, infSetting, False, "", False)
+                infSetting.txtPrevTime = pIn2String(infSetting.txtPrevTime, False, "", False)
                 infSetting.txtListNo = pIn2String(objGrid.Item(COL_LISTNO, i).Value, False, "", False)
                 infSetting.txtGroup = pIn2String(objGrid.Item(COL_GROUP, i).Value, False, "", False)
                 infSetting.TxtPassword = pIn2String(objGrid.Item(COL_PASSWORDTEXT, i).Value, False, "", False)    '手入力の場合
