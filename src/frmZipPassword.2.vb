@@ -196,6 +196,7 @@ Partial Public Class frmZipPassword
                 If mZipError = False Then
                     mbolExit = True
                     Application.Exit()
+                    Exit Sub
                 End If
 
             End If
