@@ -21,17 +21,15 @@ Public Class ListTests
         Next
     End Sub
 
-    ''' <summary>Raises Activated as Windows does when the window gets focus (Xvfb has no window manager to do it).</summary>
-    Private Shared Sub Activated(f As Form)
-        GetType(Form).GetMethod("OnActivated", Flags).Invoke(f, {EventArgs.Empty})
-        Application.DoEvents()
-    End Sub
-
+    ''' <summary>Shows the list and waits until the window manager has activated it (the grid is built then).</summary>
     Private Shared Function OpenList() As frmList
         Dim f As New frmList
         f.Show()
-        Application.DoEvents()
-        Activated(f)
+        For i = 1 To 100
+            Application.DoEvents()
+            If f.objGrid.ColumnCount > 0 Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
         Return f
     End Function
 
@@ -171,12 +169,14 @@ Public Class ListTests
         Dim frm = Harness.OpenMain()
         Assert.DoesNotContain("Alpha", frm.CmbZipNm.Items.Cast(Of String))
         Dim drive As New Timer With {.Interval = 50}
+        Dim intTicks = 0
         AddHandler drive.Tick, Sub()
                                    Dim f = Application.OpenForms.OfType(Of frmList).FirstOrDefault(Function(x) x.Modal)
-                                   If f Is Nothing Then Return
+                                   intTicks += 1
+                                   ' Waits up to 5 s for the window manager to activate the list (its grid is built then).
+                                   If f Is Nothing OrElse (f.objGrid.ColumnCount = 0 AndAlso intTicks < 100) Then Return
                                    drive.Stop()
                                    Try
-                                       Activated(f)
                                        Import(f, strFile, DialogResult.Yes, "Alpha")
                                        f.CmdClose.PerformClick()
                                    Finally

@@ -180,12 +180,12 @@ Public Class StartTests
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid.ToString("N").Substring(0, 8))).FullName
     End Function
 
-    ''' <summary>Polls the X window tree until a viewable top-level window's block matches; Nothing on timeout or exit.</summary>
+    ''' <summary>Polls the X window tree until the block of a viewable window in a window manager's frame matches; Nothing on timeout or exit.</summary>
     Private Shared Function WaitWindow(p As Process, match As Func(Of String, Boolean), Optional intMs As Integer = 30000) As String
         Dim sw = Stopwatch.StartNew()
         Do While sw.ElapsedMilliseconds < intMs AndAlso Not p.HasExited
             Dim strTree = Harness.Run("xwininfo", "-root -tree").Item2
-            For Each strBlock In Text.RegularExpressions.Regex.Split(strTree, "\n(?=     0x)").Skip(1)
+            For Each strBlock In Text.RegularExpressions.Regex.Split(strTree, "\n(?=        0x)").Skip(1)
                 If match(strBlock) AndAlso Harness.Run("xwininfo", "-id " & strBlock.Trim().Split(" "c)(0)).Item2.Contains("IsViewable") Then Return strBlock
             Next
             Threading.Thread.Sleep(100)
