@@ -96,11 +96,13 @@ Module basComm
 
     '---------------------------------------------------
     '処理概要：Windows 11 か
-    '機能　　：Win32NT でビルド番号 22000 以上なら True
+    '機能　　：Win32NT で、Windows が記録したビルド番号 (CurrentBuildNumber) が 22000 以上なら True
+    '　　　　　(OSVersion は manifest のない exe には Windows 8 の 9200 を返す)
     '---------------------------------------------------
     Public Function pIsWindows11() As Boolean
         If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return (False)
-        Return (Environment.OSVersion.Version.Build >= 22000)
+        Dim strBuild As String = CStr(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion", "CurrentBuildNumber", "0"))
+        Return (Val(strBuild) >= 22000)
     End Function
 
     '---------------------------------------------------
