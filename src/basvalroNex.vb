@@ -262,6 +262,7 @@ Module basvalroNex
                 Loop Until strRead Is Nothing
                 rsFileInfo.Close()
             Catch ex As Exception
+                rRet = basComm.eRetCode.failed
                 If bolPutErrorMsg Then MsgBox("Read Error" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "確認")
             End Try
         Else
@@ -294,28 +295,28 @@ Module basvalroNex
                 cWrite.WriteLine(strDefine + KEY_PASSWORD_ENCOED + bolUnicode.ToString)
                 cWrite.WriteLine(strDefine + KEY_PASSWORD_00 + basComm.pBase64Encord(basComm.pGetUserName(), "UTF-8"))
                 cWrite.WriteLine(strDefine + KEY_PASSWORD_01 + basComm.pBase64Encord(Now.ToString("yyyyMMddHHmmss"), "UTF-8"))
-                ' Every string field of infSet must be non-Nothing here. ToString on Nothing
-                ' throws, and the exception lands in the Catch below.
-                cWrite.WriteLine(strDefine + KEY_PASSWORD + basComm.pBase64Encord(infSet.TxtPassword.ToString, "UTF-8"))
+                ' A string field left Nothing (its key missing from the file read) is written empty.
+                cWrite.WriteLine(strDefine + KEY_PASSWORD + basComm.pBase64Encord(basComm.pIn2String(infSet.TxtPassword, False, "", False), "UTF-8"))
                 cWrite.WriteLine(strDefine + KEY_PASSWORD_02 + basComm.pBase64Encord(basComm.pGetComputerName(), "UTF-8"))
-                cWrite.WriteLine(strDefine + KEY_PASSWORDSELECT + infSet.strPasswordSelect.ToString)
+                cWrite.WriteLine(strDefine + KEY_PASSWORDSELECT + basComm.pIn2String(infSet.strPasswordSelect, False, "", False))
                 cWrite.WriteLine(strDefine + KEY_CHKPASSWORDFILETEXT + infSet.ChkPasswordFileText.ToString)
                 cWrite.WriteLine(strDefine + KEY_CHKPASSWORDTEXTADD + infSet.ChkAddComment.ToString)
-                cWrite.WriteLine(strDefine + KEY_PATHPUT + infSet.TxtPath.ToString)
+                cWrite.WriteLine(strDefine + KEY_PATHPUT + basComm.pIn2String(infSet.TxtPath, False, "", False))
                 cWrite.WriteLine(strDefine + KEY_CHKPATHPUTCURRFILE + infSet.ChkPutFolder.ToString)
                 cWrite.WriteLine(strDefine + KEY_CHKZIPFILEPATHNON + infSet.ChkNoArcPath.ToString)
                 cWrite.WriteLine(strDefine + KEY_CHKFILENAMEZIPNAME + infSet.ChkFileNameZipName.ToString)
                 cWrite.WriteLine(strDefine + KEY_CHKFILENAMETIMEADD + infSet.ChkFileTime.ToString)
                 cWrite.WriteLine(strDefine + KEY_CHKEXTENDXLSADD + infSet.ChkExtendXLS.ToString)
-                cWrite.WriteLine(strDefine + KEY_HEADERADD + infSet.TxtHeader.ToString)
+                cWrite.WriteLine(strDefine + KEY_HEADERADD + basComm.pIn2String(infSet.TxtHeader, False, "", False))
                 cWrite.WriteLine(strDefine + KEY_CHKZIPFILEHEADERADD + infSet.ChkAddFileHeader.ToString)
-                cWrite.WriteLine(strDefine + KEY_TXTLISTNO + infSet.txtListNo.ToString)
-                cWrite.WriteLine(strDefine + KEY_TXTPASSWORDHINT + infSet.txtPasswordHint.ToString)
+                cWrite.WriteLine(strDefine + KEY_TXTLISTNO + basComm.pIn2String(infSet.txtListNo, False, "", False))
+                cWrite.WriteLine(strDefine + KEY_TXTPASSWORDHINT + basComm.pIn2String(infSet.txtPasswordHint, False, "", False))
                 cWrite.WriteLine(strDefine + KEY_CHKPASSWORDHINT + infSet.ChkPasswordHint.ToString)
-                cWrite.WriteLine(strDefine + KEY_TXTGROUP + infSet.txtGroup.ToString)
-                cWrite.WriteLine(strDefine + KEY_TXTPREVTIME + infSet.txtPrevTime.ToString)
+                cWrite.WriteLine(strDefine + KEY_TXTGROUP + basComm.pIn2String(infSet.txtGroup, False, "", False))
+                cWrite.WriteLine(strDefine + KEY_TXTPREVTIME + basComm.pIn2String(infSet.txtPrevTime, False, "", False))
                 cWrite.WriteLine(strDefine + KEY_CHKSAVEFILELIST + infSet.ChkSaveFileList.ToString)
             Catch ex As Exception
+                rRet = basComm.eRetCode.failed
                 If bolPutErrorMsg Then MsgBox("Write Error" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "確認")
             Finally
                 ' Closed on an error too, so the lines written stay and an export can append the next.
@@ -395,9 +396,10 @@ Module basvalroNex
                     For i = 0 To nPos
                         cWrite.WriteLine(KEY_DEFINENAME + strDefineName(i))
                     Next
-                    cWrite.Close()
                 Catch ex As Exception
                     MsgBox("Write Error" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "確認")
+                Finally
+                    cWrite.Close()
                 End Try
 
                 For i = 0 To nPos

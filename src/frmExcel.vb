@@ -210,6 +210,7 @@ Public Class frmExcel
         Application.DoEvents()
 
         mbolGridEventsOn = False
+        グラフィック.Dispose()
 
     End Sub
     Private Sub GetZipFileNm()
@@ -606,9 +607,10 @@ Public Class frmExcel
 
                 MyStreamWriter.Write("CMBFIND:" & CmbZipGroup.Text.ToString & vbCrLf)
 
-                MyStreamWriter.Close()
             Catch ex As Exception
 
+            Finally
+                MyStreamWriter.Close()
             End Try
 
         End If

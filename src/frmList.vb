@@ -557,10 +557,10 @@ Public Class frmList
                     eRc = pGetSaveZipName2SettingInfo(LstImport.Items(i), eGetSave.eGet, infSetting, True, TxtFileImport.Text, False)
                     If eRc = eRetCode.failed Then
                         bolBlank = True
+                    Else
+                        eRc = pGetSaveZipName2SettingInfo(LstImport.Items(i), eGetSave.eSave, infSetting, False, "", False)
                     End If
-                    eRc = pGetSaveZipName2SettingInfo(LstImport.Items(i), eGetSave.eSave, infSetting, False, "", False)
                     If eRc = eRetCode.failed Then
-                        err = err + 1
                         bolBlank = True
                     End If
                     If bolBlank = False Then
@@ -571,6 +571,9 @@ Public Class frmList
                 Next i
 
                 SaveZipDefineNm()
+            Else
+                mImportData = False
+                Exit Sub
             End If
 
             '完了
@@ -697,11 +700,11 @@ Public Class frmList
                     End If
                     ' ファイルの末尾に来たら終了
                 Loop Until strText1 Is Nothing
-                objFS.Close()
-
-                pControlRedrawOn(objGrid)
             Catch ex As Exception
-
+                MsgBox("Read Error" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "確認")
+            Finally
+                objFS.Close()
+                pControlRedrawOn(objGrid)
             End Try
 
             lblMessage.Visible = False
@@ -714,6 +717,7 @@ Public Class frmList
         ' The grid now matches the stored definitions, so the unsaved-change prompt is cleared.
         mChangeData = False
         mbolGridEventsOn = False
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Returns ok when no row is marked 変更.
@@ -737,9 +741,8 @@ Public Class frmList
                 ' one, so a failure on a later row leaves the earlier rows already saved and
                 ' marked 保存済.
                 strMSG2 = pIn2String(objGrid.Item(1, i).Value, False, "", False)  '定義名（キー）
-                ' The last run time has no column: the stored one is kept (the save needs every text).
+                ' The last run time has no column: the stored one is kept.
                 pGetSaveZipName2SettingInfo(strMSG2, eGetSave.eGet, infSetting, False, "", False)
-                infSetting.txtPrevTime = pIn2String(infSetting.txtPrevTime, False, "", False)
                 infSetting.txtListNo = pIn2String(objGrid.Item(COL_LISTNO, i).Value, False, "", False)
                 infSetting.txtGroup = pIn2String(objGrid.Item(COL_GROUP, i).Value, False, "", False)
                 infSetting.TxtPassword = pIn2String(objGrid.Item(COL_PASSWORDTEXT, i).Value, False, "", False)    '手入力の場合
@@ -811,7 +814,9 @@ Public Class frmList
 
                     Exit For
                 End If
+                mbolGridEventsOn = True
                 objGrid.Item(0, i).Value = "保存済"
+                mbolGridEventsOn = False
 
             End If
 
@@ -1003,11 +1008,12 @@ Public Class frmList
         ' Places the hidden pick list just below the column headers, near the password rule
         ' column.
         LstSelect.Top = objGrid.Top + objGrid.ColumnHeadersHeight
-        LstSelect.Left = objGrid.Left + objGrid.Columns(COL_編集).Width + objGrid.Columns(COL_編集).Width + objGrid.Columns(COL_定義名).Width + objGrid.Columns(COL_LISTNO).Width
+        LstSelect.Left = objGrid.Left + objGrid.RowHeadersWidth + objGrid.Columns(COL_編集).Width + objGrid.Columns(COL_定義名).Width + objGrid.Columns(COL_LISTNO).Width + objGrid.Columns(COL_GROUP).Width
         Application.DoEvents()
 
 
         mbolGridEventsOn = False
+        g.Dispose()
 
     End Sub
     Private Sub GetSaveFormSetting(ByVal bolGet As eGetSave)
@@ -1109,10 +1115,10 @@ Public Class frmList
                 ' Boolean.ToString writes True or False, which the read branch above matches
                 ' case-insensitively.
                 objFS.Write("ZipDefineReplace" & mKEY_KUGI & ChkImportReplace.Checked.ToString & vbCrLf)
-
-                objFS.Close()
             Catch ex As Exception
 
+            Finally
+                objFS.Close()
             End Try
 
         End If
@@ -1147,14 +1153,14 @@ Public Class frmList
                 objFS.WriteLine(LstCurrZipDefine.Items(i).ToString)
             Next i
 
-            objFS.Close()
-
         Catch ex As Exception
 
             strErr = "SaveZipFileNm Save Error"
             strErr = strErr & vbCrLf & " " & ex.Message
 
             MsgBox(strErr, MsgBoxStyle.Critical, "確認")
+        Finally
+            objFS.Close()
         End Try
 
     End Sub

@@ -141,7 +141,7 @@ Public Class frmWallPaper
         Dim strHedName As String = ""
 
 
-        With Me.CreateGraphics
+        Using objGraphics As Graphics = Me.CreateGraphics
 
             ' While this flag is set, the grid is not rebuilt. GetZipFileNm holds it while filling
             ' rows, so a rebuild cannot wipe them halfway through.
@@ -193,11 +193,11 @@ Public Class frmWallPaper
                 ' The two wide characters pad the header before measuring. For example, a measured
                 ' width of 80 gives a column width of 108 after the 1.35 factor.
                 strHedName = objGrid.Columns(cCol.Index).HeaderCell.Value & "ああ"
-                cCol.Width = (.MeasureString(strHedName, Me.Font).Width)
+                cCol.Width = (objGraphics.MeasureString(strHedName, Me.Font).Width)
 
                 Select Case cCol.Index
                     Case COL_定義名
-                        cCol.Width = (.MeasureString(strHedName, Me.Font).Width * 1.35)
+                        cCol.Width = (objGraphics.MeasureString(strHedName, Me.Font).Width * 1.35)
                         objGrid.Columns(cCol.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
                     Case Else
                         objGrid.Columns(cCol.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -210,7 +210,7 @@ Public Class frmWallPaper
             Application.DoEvents()
 
             mbolGridEventsOn = False
-        End With
+        End Using
 
     End Sub
 
@@ -560,16 +560,16 @@ GetZipFileNmEnd01:
                 objStreamWriter.WriteLine("------------------------------------------------------")
                 ' This header line contains a colon, so it is read back as the key "# File Make
                 ' Date:" and ignored by Case Else. The dash lines have no colon and are skipped.
-                objStreamWriter.WriteLine("# File Make Date:" & Strings.Format(Now, "yyyy/MM/dd hh:mm:ss"))
+                objStreamWriter.WriteLine("# File Make Date:" & Strings.Format(Now, "yyyy/MM/dd HH:mm:ss"))
                 objStreamWriter.WriteLine("------------------------------------------------------")
 
                 ' Only the chosen group is saved, under the key CmbFind.
                 objStreamWriter.Write("CmbFind" & mKEY_KUGI & CmbZipGroup.Text.ToString & vbNewLine)
 
-                objStreamWriter.Close()
-
             Catch ex As Exception
 
+            Finally
+                objStreamWriter.Close()
             End Try
 
         End If

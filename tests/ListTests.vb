@@ -151,6 +151,9 @@ Public Class ListTests
     <Fact>
     Public Sub L4_ExportWritesEveryDefinitionToDesktop()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "pw1", Harness.Desktop}, {"Gamma", basvalroNex.pMSG_PASSWORD_年月, "", ""})
+        ' A settings file without a key (TXT_GROUP) is exported whole, the missing key empty.
+        Dim strGamma = Path.Combine(Harness.AppDir, "Setting", "Gamma", "ArcSetting.ini")
+        File.WriteAllLines(strGamma, File.ReadAllLines(strGamma).Where(Function(s) Not s.StartsWith("TXT_GROUP:")))
         Dim f = OpenList()
         Dim texts = Harness.Answering(DialogResult.Yes, Sub() f.CmdExport.PerformClick())
         f.Close()
@@ -160,6 +163,8 @@ Public Class ListTests
         Assert.Contains("DEFINENAME:Gamma", lines)
         Assert.Contains("Alpha_PASSWORD:" & B64("pw1"), lines)
         Assert.Contains("Gamma_PASSWORD_SELECT:" & basvalroNex.pMSG_PASSWORD_年月, lines)
+        Assert.Contains("Gamma_TXT_GROUP:", lines)
+        Assert.Contains("Gamma_CHK_SAVE_FILE_LIST:False", lines)
     End Sub
 
     <Fact>
@@ -207,14 +212,16 @@ Public Class ListTests
     <InlineData(cPass, "a@b", "パスワードには、@を使用することはできません.")>
     <InlineData(cHint, "a*b", "パスワードヒントに禁止文字が含まれています \/:*?""<>|")>
     Public Sub UpDate_BadRowTurnsRedAndStops(intCol As Integer, strValue As String, strMessage As String)
-        Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "pw1", Harness.Desktop}, {"Beta", basvalroNex.pMSG_PASSWORD_年月, "", ""})
+        Define({"Aaa", basvalroNex.pMSG_PASSWORD_年月, "", ""}, {"Alpha", basvalroNex.pMSG_PASSWORD_固定, "pw1", Harness.Desktop}, {"Beta", basvalroNex.pMSG_PASSWORD_年月, "", ""})
         Dim strBeta = Ini("Beta")
         Dim f = OpenList()
+        Cell(f, "Aaa", cGroup).Value = "A2"
         Cell(f, "Alpha", intCol).Value = strValue
         Cell(f, "Beta", cGroup).Value = "B2"
         Assert.Equal({"更新しますか?", strMessage}, UpDate(f))
         Assert.Equal(Color.Red, Cell(f, "Alpha", intCol).Style.BackColor)
         Assert.Equal("変更", Cell(f, "Beta", cEdit).Value)
+        Assert.Equal("保存済", Cell(f, "Aaa", cEdit).Value)
         f.Close()
         Assert.Equal(strBeta, Ini("Beta"))
     End Sub
@@ -346,6 +353,24 @@ Public Class ListTests
         Assert.Equal({"対象データがありません."}, Harness.Answering(DialogResult.OK, Sub() f.CmdDelAll.PerformClick()))
         Assert.Equal({"対象データがありません."}, Harness.Answering(DialogResult.OK, Sub() f.CmdDel1.PerformClick()))
         f.Close()
+    End Sub
+
+    ''' <summary>No to the import confirmation imports nothing; a definition that cannot be read from the file is not saved and counts as one error.</summary>
+    <Fact>
+    Public Sub Import_NoOrUnreadableDefinitionSavesNothing()
+        Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "new1", Harness.Desktop}, {"Beta", basvalroNex.pMSG_PASSWORD_年月, "", ""})
+        Dim strFile = ExportAndReset()
+        File.WriteAllLines(strFile, File.ReadAllLines(strFile).Select(Function(s) If(s.StartsWith("Alpha_PASSWORD:"), "Alpha_PASSWORD:%%", s)))
+        Dim f = OpenList()
+        Assert.Equal({"Importを行います."}, Import(f, strFile, DialogResult.No, "Beta"))
+        Assert.Empty(f.LstCurrZipDefine.Items)
+        f.LstDefine.SelectedItems.Add("Alpha")
+        f.CmdAdd1.PerformClick()
+        Dim texts = Harness.Answering(DialogResult.Yes, Sub() f.CmdImportSetting.PerformClick())
+        Assert.Equal("Importが完了しました." & vbCrLf & " 1 のエラーがありました." & vbCrLf & "再読み込みします.", texts(1))
+        Assert.Equal({"Beta"}, f.LstCurrZipDefine.Items.Cast(Of String).ToArray())
+        f.Close()
+        Assert.False(File.Exists(Path.Combine(Harness.AppDir, "Setting", "Alpha", "ArcSetting.ini")))
     End Sub
 
     ''' <summary>Importing over an existing definition: only with ChkImportReplace checked and a Yes.</summary>
