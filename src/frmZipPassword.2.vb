@@ -129,7 +129,8 @@ Partial Public Class frmZipPassword
                 ' This name marks the "Send to" entry that picks the definition from the files'
                 ' names instead of naming one.
                 If strZipNm = mMSG_SENDTOEXTEND_TEXT Then '探して圧縮の場合
-                    '引数のファイルリストを設定
+                    '引数のファイルリストを設定 (FreeZip の保存済みリストは除く)
+                    LstFile.Items.Clear()
                     For Idx = 1 To UBound(aryComLine)
                         If InStr(UCase(aryComLine(Idx)), "/P:") = 1 Then
                             Continue For

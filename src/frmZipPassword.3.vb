@@ -302,8 +302,9 @@ Partial Public Class frmZipPassword
                 objStreamWriter.WriteLine("------------------------------------------------------")
                 objStreamWriter.Write("SETPASSWORDEXCEL:" & CmbFileExtend.Text.ToString & vbCrLf)
                 objStreamWriter.Write("SUBFOLDER:" & ChkFolderSub.Checked.ToString & vbCrLf)
-                objStreamWriter.Close()
             Catch ex As Exception
+            Finally
+                objStreamWriter.Close()
             End Try
         End If
 
@@ -400,6 +401,7 @@ Partial Public Class frmZipPassword
             Call ShowlblMessage(False, "圧縮処理中です...")
             LstLog.Visible = False
 
+            mReadRun = False
             Return eRetCode.ok
         End If
 
@@ -681,7 +683,7 @@ Partial Public Class frmZipPassword
             If strPasswordZip = "" Or stmPasswordHint = True Then
                 strArgLine = "-g -q " & strPathPutFile & " """ & strTargetFile & """"
             Else
-                strArgLine = "-r -q -P " & strPasswordZip & " " & strPathPutFile & " """ & strTargetFile & """"
+                strArgLine = "-r -q -P """ & strPasswordZip & """ " & strPathPutFile & " """ & strTargetFile & """"
             End If
 
 
@@ -736,11 +738,16 @@ Partial Public Class frmZipPassword
 
         Call ShowlblMessage(True, "作業フォルダから複写中です...")
 
-        ' The destination is replaced by the finished work copy, and the work copy is then
-        ' removed. None of these three results is checked.
+        ' The destination is replaced by the finished work copy. The work copy is removed only
+        ' once it is copied; otherwise it is kept and the run counts as failed.
         pFileDelete(strPathZipFile, "")
-        pFileCopy(strPathFileNet, strPathZipFile, True)
-        pFileDelete(strPathFileNet, "")
+        If pFileCopy(strPathFileNet, strPathZipFile, True) = eRetCode.ok Then
+            pFileDelete(strPathFileNet, "")
+        Else
+            mZipError = True
+            LogAdd("err.作業用ファイルからの複写失敗...", False)
+            LogAdd("-->" & strPathFileNet, False)
+        End If
 
         ' The note is written beside the final archive as "<archive>.パスワード.txt". It uses
         ' Shift-JIS, like the comment template read below.
@@ -791,7 +798,7 @@ Partial Public Class frmZipPassword
                 Writer.WriteLine("------------------------------------------------------")
                 Writer.WriteLine("File Date          : " & Format(Now, "yyyy/MM/dd HH:mm:ss"))
                 Writer.WriteLine("圧縮ファイル定義名 : " & CmbZipNm.Text)
-                Writer.WriteLine("圧縮ファイル名     : " & strFilePathName & ".zip")
+                Writer.WriteLine("圧縮ファイル名     : " & pGetFilePathName2FileName(strPathZipFile))
                 ' This line is empty when no password was set.
                 Writer.WriteLine("Password           : " & strPasswordZip)
                 Writer.WriteLine("------------------------------------------------------")
@@ -841,7 +848,8 @@ Partial Public Class frmZipPassword
             GetSaveZipFileSetting(eGetSave.eSave)
         End If
         mReadRun = False
-        Return rcExist
+        If mZipError = True Then Return eRetCode.failed
+        Return eRetCode.ok
 
 ' Reached only from the failed delete of an existing output archive.
 Ending:

@@ -40,8 +40,13 @@ Partial Public Class frmZipPassword
                 objStreamWrite.WriteLine("      @@パスワード@@")
                 objStreamWrite.WriteLine("      (半角小文字)")
                 objStreamWrite.WriteLine("メールが届いていない場合は、ご連絡ください.")
-                objStreamWrite.Close()
             Catch ex As Exception
+                strMsg = "PasswordComment.txtを作成できませんでした."
+                strMsg &= vbCrLf & " " & ex.Message
+                MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
+                Exit Sub
+            Finally
+                objStreamWrite.Close()
             End Try
         End If
 
@@ -219,6 +224,7 @@ Partial Public Class frmZipPassword
             ' The dummy value is written right after CreateSubKey, which creates every missing key
             ' in the path.
             objRegKey.SetValue("Dummy", "StringValue")
+            objRegKey.Close()
 
             ' The parent key is opened read-only, so the key is opened again below with write
             ' access.
@@ -231,6 +237,7 @@ Partial Public Class frmZipPassword
             Next
 
             strSubKey = pIn2String(objRegKey.GetValue(""), False, "", False)
+            objRegKey.Close()
 
             objRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strPathInprocServer32, True)
             ' Passing False means no exception is raised when the default value is absent.
@@ -238,6 +245,7 @@ Partial Public Class frmZipPassword
 
             ' The default value is set to a single space.
             objRegKey.SetValue("", " ")
+            objRegKey.Close()
 
             Exit Sub
 

@@ -181,11 +181,12 @@ ChkZipFileSettingErr:
                         Call pAddComboBoxItem(strData, Me.CmbFileExtend, True, False, False)
                     End If
                 Loop Until strData Is Nothing
-                srRead.Close()
             Catch ex As Exception
                 strErr = "GetSaveFileExtend Read Error"
                 strErr = strErr & vbCrLf & " " & ex.Message
                 MsgBox(strErr, MsgBoxStyle.Critical, "確認")
+            Finally
+                srRead.Close()
             End Try
 
 GetSaveFileExtendFileNone:
@@ -195,7 +196,7 @@ GetSaveFileExtendFileNone:
             If System.IO.File.Exists(strList) Then
                 System.IO.File.Delete(strList)
                 If System.IO.File.Exists(strList) Then
-                    Exit Sub
+                    GoTo getSaveFileExtendEnd
                 End If
             End If
             Dim strData As String
@@ -208,12 +209,13 @@ GetSaveFileExtendFileNone:
                     strData = Me.CmbFileExtend.Items(i).ToString()
                     srSave.WriteLine(strData)
                 Next
-                srSave.Close()
             Catch ex As Exception
                 strErr = "GetSaveFileExtend Save Error"
                 strErr = strErr & vbCrLf & " " & ex.Message
                 MessageBox.Show(Me, strErr, "確認",
                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Finally
+                srSave.Close()
             End Try
         End If
 
@@ -243,6 +245,7 @@ getSaveFileExtendEnd:
         Dim strMsg As String = ""
         Dim intCnt As Integer = 0
         Dim logFileFull As String = ""
+        Dim fs As IO.StreamWriter = Nothing
         logFileFull = GetLogFileFull()
 
         Try
@@ -262,7 +265,7 @@ getSaveFileExtendEnd:
 
             ' False overwrites the file. It is written as Shift-JIS, so reading it with another
             ' encoding garbles the Japanese text.
-            Dim fs As New IO.StreamWriter(logFileFull, False,
+            fs = New IO.StreamWriter(logFileFull, False,
                 System.Text.Encoding.GetEncoding("Shift-JIS"))
 
             fs.WriteLine("#-----------------------------------")
@@ -294,6 +297,7 @@ getSaveFileExtendEnd:
             End If
 
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             strMsg = "OutPugToLogFile.でエラーがありました."
             strMsg = strMsg & vbCrLf & " " & ex.Message
             strMsg = strMsg & vbCrLf & "のエラーがありました."

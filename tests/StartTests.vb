@@ -53,16 +53,21 @@ Public Class StartTests
         Assert.Equal(0, intExit.Value)
     End Sub
 
-    ' S3: /P:探して圧縮 takes the definition named in the first file's name; without /P it is FreeZip.
+    ' S3: /P:探して圧縮 takes the definition named in the first file's name (not in FreeZip's saved list); without /P it is FreeZip.
     <Fact>
     Public Sub S3_SearchPicksDefinitionFromFirstFileNameElseFreeZip()
         Dim strSales = NewFolder()
         Dim strFree = NewFolder()
+        Dim files = Harness.MakeFiles("月報_ＳＡＬＥＳ.txt", "b.txt")
         Dim frm = Harness.OpenMain()
         Harness.SaveDefinition(frm, "sales", basvalroNex.pMSG_PASSWORD_固定, "p-sales", strSales)
+        frm.CmbZipNm.Text = "FreeZip"
+        Application.DoEvents()
+        frm.ChkSaveFileList.Checked = True
+        frm.LstFile.Items.Add(files(1))
         Harness.SaveDefinition(frm, "FreeZip", basvalroNex.pMSG_PASSWORD_固定, "p-free", strFree)
         frm.Close()
-        Dim files = Harness.MakeFiles("月報_ＳＡＬＥＳ.txt", "b.txt")
+        Assert.Equal({files(1)}, File.ReadAllLines(Path.Combine(Harness.AppDir, "Setting", "FreeZip", "ArcFile.lst")))
 
         Dim intExit = RunZip(20000, "/P:探して圧縮", files(0), files(1))
         Assert.Equal(2, Harness.ZipEntries(Assert.Single(Directory.GetFiles(strSales, "*.zip")), "p-sales").Length)
@@ -157,7 +162,11 @@ Public Class StartTests
     ''' <summary>Whether the process ended within the time; it is killed when not.</summary>
     Private Shared Function Ended(p As Process, intMs As Integer) As Boolean
         If p.WaitForExit(intMs) Then Return True
-        p.Kill()
+        ' It may still end by itself between the wait and the kill.
+        Try
+            p.Kill()
+        Catch ex As Exception When p.HasExited
+        End Try
         p.WaitForExit()
         Return False
     End Function

@@ -11,7 +11,7 @@ Public Class ZipRuleTests
     End Sub
 
     ''' <summary>Fills the main window with definition "Def" and the files, lets setup change it, runs pStartZip; returns the output folder.</summary>
-    Private Shared Function ZipWith(strRule As String, strPassword As String, files() As String, Optional setup As Action(Of frmZipPassword) = Nothing) As String
+    Private Shared Function ZipWith(strRule As String, strPassword As String, files() As String, Optional setup As Action(Of frmZipPassword) = Nothing, Optional texts() As String = Nothing) As String
         Dim strOut = Path.Combine(Path.GetTempPath(), "out" & Guid.NewGuid.ToString("N").Substring(0, 8))
         Directory.CreateDirectory(strOut)
         Dim frm = Harness.OpenMain()
@@ -30,7 +30,7 @@ Public Class ZipRuleTests
         frm.LstFile.Items.Clear()
         frm.LstFile.Items.AddRange(files)
         If setup IsNot Nothing Then setup(frm)
-        Assert.Empty(Harness.Answering(DialogResult.Yes, Sub() frm.pStartZip()))
+        Assert.Equal(If(texts, {}), Harness.Answering(DialogResult.Yes, Sub() frm.pStartZip()))
         frm.Close()
         Return strOut
     End Function
@@ -44,7 +44,7 @@ Public Class ZipRuleTests
     <InlineData(basvalroNex.pMSG_PASSWORD_当日, "Fx9", "yyyyMMdd")>
     <InlineData(basvalroNex.pMSG_PASSWORD_年月, "Fx9", "yyyyMM")>
     <InlineData(basvalroNex.pMSG_PASSWORD_乱数, "Fx9", Nothing)>
-    <InlineData(basvalroNex.pMSG_PASSWORD_固定, "Fx9", "")>
+    <InlineData(basvalroNex.pMSG_PASSWORD_固定, "F x9", "")>
     <InlineData(basvalroNex.pMSG_PASSWORD_固定年月, " Fx9 ", "yyyyMM")>
     <InlineData(basvalroNex.pMSG_PASSWORD_固定当日, "Fx9", "yyyyMMdd")>
     <InlineData(basvalroNex.pMSG_PASSWORD_なし, "Fx9", "")>
@@ -122,6 +122,15 @@ Public Class ZipRuleTests
         Next
         Dim strNone = ZipWith(basvalroNex.pMSG_PASSWORD_固定, "s3cret", files)
         Assert.Equal({"Def.zip"}, Directory.GetFiles(strNone).Select(Function(f) Path.GetFileName(f)))
+    End Sub
+
+    ''' <summary>An archive that cannot be copied to the output folder stays in the work folder, and the run is reported failed.</summary>
+    <Fact>
+    Public Sub OutputFolderMissing_WorkArchiveKeptAndRunFails()
+        Dim strWork = Path.Combine(Path.GetTempPath(), "Def.zip")
+        ZipWith(basvalroNex.pMSG_PASSWORD_固定, "Fx9", Harness.MakeFiles("a.txt"), Sub(f) f.TxtPathPut.Text = Path.Combine(Path.GetTempPath(), "missing", "out"), {"ログファイルを開きますか?"})
+        Assert.Equal({"a.txt"}, Harness.ZipEntries(strWork, "Fx9"))
+        File.Delete(strWork)
     End Sub
 
     ''' <summary>ChkForm refuses each bad definition (name, rule, password, output folder or own, hint) with its message; a good one reaches the confirmation.</summary>
