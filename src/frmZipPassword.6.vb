@@ -1,4 +1,0 @@
-Partial Public Class frmZipPassword
-    Inherits System.Windows.Forms.Form
-
-End Class
