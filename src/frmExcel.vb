@@ -34,7 +34,7 @@ Public Class frmExcel
     '*  変数定義
     '***********************************************
     ' Grid Colum 定数
-    Private mGridRowHeiht As Double = 0
+    Private mGridRowHeight As Double = 0
 
     Private mbolGridEventsOn As Boolean = False
     Private mPrevRowIndex As Integer = -1
@@ -59,10 +59,10 @@ Public Class frmExcel
     '*************************************************************************************
     Private Sub CmdClose_Click(sender As Object, e As EventArgs) Handles CmdClose.Click
         Dim strMsg As String = "終了します."
-        Dim bolVaเusReturn As MsgBoxResult = MsgBoxResult.No
+        Dim eRet As MsgBoxResult = MsgBoxResult.No
 
-        bolVaเusReturn = MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If bolVaเusReturn <> MsgBoxResult.Yes Then Exit Sub
+        eRet = MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If eRet <> MsgBoxResult.Yes Then Exit Sub
 
         pMainFormShow = False
 
@@ -99,7 +99,7 @@ Public Class frmExcel
     '   備  考    ：
     '   履  歴    ：created 2010.12.14(Tue)
     '*****************************************************************************
-    Private Sub frmExcelr_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmExcel_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.AllowDrop = True
         LstFile.AllowDrop = True
@@ -175,27 +175,27 @@ Public Class frmExcel
         objGrid.Columns.Add("COL_" & COL_定義名.ToString, "定 義 名")
         objGrid.Columns.Add("COL_" & COL_PASSWORD.ToString, "Password")
 
-        For Each att As DataGridViewColumn In objGrid.Columns
+        For Each cCol As DataGridViewColumn In objGrid.Columns
 
 
-            objGrid.Columns(att.Index).ReadOnly = True
+            objGrid.Columns(cCol.Index).ReadOnly = True
 
-            Select Case att.Index
+            Select Case cCol.Index
                 Case COL_定義名
-                    att.SortMode = DataGridViewColumnSortMode.Automatic
+                    cCol.SortMode = DataGridViewColumnSortMode.Automatic
                 Case Else
-                    att.SortMode = DataGridViewColumnSortMode.NotSortable
+                    cCol.SortMode = DataGridViewColumnSortMode.NotSortable
             End Select
 
-            Ｉｎ文字列 = objGrid.Columns(att.Index).HeaderCell.Value & "ああ"
-            att.Width = グラフィック.MeasureString(Ｉｎ文字列, Me.Font).Width
+            Ｉｎ文字列 = objGrid.Columns(cCol.Index).HeaderCell.Value & "ああ"
+            cCol.Width = グラフィック.MeasureString(Ｉｎ文字列, Me.Font).Width
 
-            Select Case att.Index
+            Select Case cCol.Index
                 Case COL_定義名
-                    att.Width = グラフィック.MeasureString(Ｉｎ文字列, Me.Font).Width * 1.25
-                    objGrid.Columns(att.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
+                    cCol.Width = グラフィック.MeasureString(Ｉｎ文字列, Me.Font).Width * 1.25
+                    objGrid.Columns(cCol.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
                 Case Else
-                    objGrid.Columns(att.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
+                    objGrid.Columns(cCol.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             End Select
 
 
@@ -243,12 +243,12 @@ Public Class frmExcel
                 Do
                     strIn = MyStreamReader.ReadLine()
 
-                    If strIn = "<新規作成:圧縮名を変更してください.>" Then Continue Do
-                    If strIn = "  " Then Continue Do
+                    If strIn = pMSG_NEW Then Continue Do
+                    If strIn = pMSG_NO Then Continue Do
                     If strIn = "" Then Continue Do
 
                     objGrid.Rows.Add("ROW_" & strIn)
-                    If mGridRowHeiht = 0 Then mGridRowHeiht = objGrid.Rows(objGrid.Rows.Count - 1).Height
+                    If mGridRowHeight = 0 Then mGridRowHeight = objGrid.Rows(objGrid.Rows.Count - 1).Height
 
                     intRowIndex = objGrid.RowCount - 1
 
@@ -258,14 +258,14 @@ Public Class frmExcel
                     intRetCode = pGetSaveZipName2SettingInfo(strIn, eGetSave.eGet, inf, False, "", False)
                     If intRetCode = eRetCode.ok Then
                         Select Case inf.strPasswordSelect
-                            Case "当日日付をパスワードにする(yyyymmdd)"
+                            Case pMSG_PASSWORD_当日
                                 objGrid.Item(COL_PASSWORD, intRowIndex).Value = mMSG_PASSWORD日付
-                            Case "年月をパスワードにする(yyyymm)"
+                            Case pMSG_PASSWORD_年月
                                 objGrid.Item(COL_PASSWORD, intRowIndex).Value = mMSG_PASSWORD年月
-                            Case "乱数によりパスワードを作成する"
-                            Case "固定パスワード"
+                            Case pMSG_PASSWORD_乱数
+                            Case pMSG_PASSWORD_固定
                                 objGrid.Item(COL_PASSWORD, intRowIndex).Value = inf.TxtPassword
-                            Case "パスワードをつけない"
+                            Case pMSG_PASSWORD_なし
                         End Select
 
                         strIn = strIn & vbTab & inf.txtGroup & vbTab & pIn2String(objGrid.Item(COL_PASSWORD, intRowIndex).Value, False, "", False)
@@ -299,13 +299,13 @@ Public Class frmExcel
 
     Private Sub objGrid_DragDrop(sender As Object, e As DragEventArgs) Handles objGrid.DragDrop
         Dim lngCntRow As Integer = 0
-        Dim strFileNm As String = ""
+        Dim strExtend As String = ""
         Dim 拡張 As String = ""
         Dim bolReturn As Boolean = False
         Dim excelApp As Microsoft.Office.Interop.Excel.Application
         Dim wb2 As Excel.Workbook = Nothing
-        Dim path As String = ""
-        Dim strMsg As String = ""
+        Dim strFileName As String = ""
+        Dim strZipDefineName As String = ""
         Dim strPassword As String = ""
         Dim arr() As String
         Dim objPosition As System.Drawing.Point
@@ -320,14 +320,14 @@ Public Class frmExcel
             Exit Sub
         End If
 
-        strFileNm = pGetFileName2ExtendName(arr(0))
-        path = pGetFilePathName2FileName(arr(0))
+        strExtend = pGetFileName2ExtendName(arr(0))
+        strFileName = pGetFilePathName2FileName(arr(0))
 
-        Select Case LCase(strFileNm)
+        Select Case LCase(strExtend)
             Case "xls"
             Case "xlsx"
             Case Else
-                lblStatuMessage.Text = "Excel以外無効:" & strFileNm
+                lblStatuMessage.Text = "Excel以外無効:" & strExtend
                 Exit Sub
         End Select
 
@@ -351,8 +351,8 @@ Public Class frmExcel
             ' Excelを起動
             excelApp = Nothing
 
-            strMsg = pIn2String(objGrid.Item(0, objHitTestInfo.RowIndex).Value.ToString(), False, "", False)
-            strPassword = pIn2String(objGrid.Item(1, objHitTestInfo.RowIndex).Value, False, "", False)
+            strZipDefineName = pIn2String(objGrid.Item(COL_定義名, objHitTestInfo.RowIndex).Value.ToString(), False, "", False)
+            strPassword = pIn2String(objGrid.Item(COL_PASSWORD, objHitTestInfo.RowIndex).Value, False, "", False)
 
             excelApp = New Microsoft.Office.Interop.Excel.Application
 
@@ -369,7 +369,7 @@ Public Class frmExcel
                     Application.DoEvents()
 
                     For Each wb2 In excelApp.Workbooks
-                        If LCase(wb2.Name) = LCase(path) Then
+                        If LCase(wb2.Name) = LCase(strFileName) Then
                             excelApp.Visible = True
                             bolReturn = True
                             Application.DoEvents()
@@ -397,7 +397,7 @@ Public Class frmExcel
                     Application.DoEvents()
 
                     excelApp.ActiveWorkbook.SaveAs(arr(0), Missing.Value, strPassword, Missing.Value, Missing.Value, Missing.Value, Excel.XlSaveAsAccessMode.xlNoChange, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value)
-                    LogPassword(strMsg, strPassword, arr(0))
+                    LogPassword(strZipDefineName, strPassword, arr(0))
 
 
                 Catch ex As Exception
@@ -444,8 +444,8 @@ Public Class frmExcel
                 iRow = objGrid.RowCount - 1
 
                 'Column Add
-                objGrid.Item(0, iRow).Value = strArr(0)
-                objGrid.Item(1, iRow).Value = strArr(2)
+                objGrid.Item(COL_定義名, iRow).Value = strArr(0)
+                objGrid.Item(COL_PASSWORD, iRow).Value = strArr(2)
 
 
                 objGrid.Rows(iRow).Selected = False
@@ -466,8 +466,8 @@ Public Class frmExcel
                     iRow = objGrid.RowCount - 1
 
                     'Column Add
-                    objGrid.Item(0, iRow).Value = strArr(0)
-                    objGrid.Item(1, iRow).Value = strArr(2)
+                    objGrid.Item(COL_定義名, iRow).Value = strArr(0)
+                    objGrid.Item(COL_PASSWORD, iRow).Value = strArr(2)
 
 
                     objGrid.Rows(iRow).Selected = False
@@ -497,7 +497,7 @@ Public Class frmExcel
     Private Sub objGrid_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles objGrid.RowEnter
         If mbolGridEventsOn = True Then Exit Sub
 
-        lblStatuMessage.Text = pIn2String(objGrid.Item(1, e.RowIndex).Value, False, "", False)
+        lblStatuMessage.Text = pIn2String(objGrid.Item(COL_PASSWORD, e.RowIndex).Value, False, "", False)
         If pIn2String(lblStatuMessage.Text, False, "", False) = "" Then Exit Sub
 
         If ChkClipBord.Checked Then
@@ -605,7 +605,7 @@ Public Class frmExcel
                 MyStreamWriter.Write("CHKCLIPBPORD:" & ChkClipBord.Checked.ToString & vbCrLf)
                 MyStreamWriter.Write("SetExcelPassword:" & ChkSetPassword.Checked.ToString & vbCrLf)
 
-                MyStreamWriter.Write("CMBFIND:" & CmbZipGroup.Text.ToString & vbCrLf)
+                MyStreamWriter.Write("CMBFIND:" & CmbZipGroup.Text & vbCrLf)
 
             Catch ex As Exception
 
@@ -674,11 +674,11 @@ Public Class frmExcel
         Dim bolY As Boolean = False
 
         Dim strMsg As String = "ログを削除します"
-        Dim bolVaเusReturn As MsgBoxResult = MsgBoxResult.No
+        Dim eRet As MsgBoxResult = MsgBoxResult.No
 
         'Log削除チェック
-        bolVaเusReturn = MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If bolVaเusReturn <> MsgBoxResult.Yes Then Exit Sub
+        eRet = MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If eRet <> MsgBoxResult.Yes Then Exit Sub
 
 
         'Logファイルの削除
@@ -704,11 +704,8 @@ Public Class frmExcel
 
     Private Sub CmdLog_Click(sender As Object, e As EventArgs) Handles CmdLog.Click
         Dim strRoot As String = pGetPath2GalratecAppExeRoute()
-        Dim logText As String = mFILE_LOG
 
-        logText = pAdd_PathFile(strRoot, mFILE_LOG)
-
-        pOpenTextFile(logText)
+        pOpenTextFile(pAdd_PathFile(strRoot, mFILE_LOG))
 
     End Sub
 

@@ -21,7 +21,7 @@ Public Class frmWallPaper
     Const mMSG_ALL As String = "<全て>"
 
 
-    Dim mGridRowHeiht As Double = 0
+    Dim mGridRowHeight As Double = 0
 
     Dim mbolGridEventsOn As Boolean = False
 
@@ -258,7 +258,7 @@ Public Class frmWallPaper
                     strLine = objStreamReader.ReadLine()       '   1行ずつ読み込む
 
                     ' Skips the placeholder entry for a new definition and lines of two spaces.
-                    If strLine = "<新規作成:圧縮名を変更してください.>" Or strLine = "  " Then
+                    If strLine = pMSG_NEW Or strLine = pMSG_NO Then
                         Continue Do
                     End If
 
@@ -270,8 +270,8 @@ Public Class frmWallPaper
                         Case Else
                             objGrid.Rows.Add(New Object() {"ROW_" & strLine})
 
-                            If mGridRowHeiht = 0 Then
-                                mGridRowHeiht = objGrid.Rows(objGrid.Rows.Count - 1).Height
+                            If mGridRowHeight = 0 Then
+                                mGridRowHeight = objGrid.Rows(objGrid.Rows.Count - 1).Height
                             End If
 
                             subi = objGrid.RowCount - 1
@@ -479,7 +479,7 @@ GetZipFileNmEnd01:
     Private Sub GetSaveFormSetting(bolGet As eGetSave)
         Dim strPath As String = pGetPath2GalratecAppExeRoute()
         Dim intPos As Integer = 0
-        Dim strRouteName As String
+        Dim strKey As String
         Dim intFreeNo As Integer
         Dim objStreamReader As StreamReader
         Dim strLine As String
@@ -510,7 +510,7 @@ GetZipFileNmEnd01:
                             ' The key keeps its trailing colon, so the cases below compare against
                             ' "CmbFind:". The value is everything after the first colon, so a
                             ' group name containing ":" survives intact.
-                            strRouteName = Mid(strLine, 1, intPos)
+                            strKey = Mid(strLine, 1, intPos)
                             strVal = Mid(strLine, intPos + 1)
 
                             If UCase(strVal) = "TRUE" Then
@@ -519,7 +519,7 @@ GetZipFileNmEnd01:
                                 bolVal = False
                             End If
 
-                            Select Case strRouteName
+                            Select Case strKey
 
                                 Case "CmbFind" & mKEY_KUGI
                                     Me.CmbZipGroup.Text = strVal
@@ -564,7 +564,7 @@ GetZipFileNmEnd01:
                 objStreamWriter.WriteLine("------------------------------------------------------")
 
                 ' Only the chosen group is saved, under the key CmbFind.
-                objStreamWriter.Write("CmbFind" & mKEY_KUGI & CmbZipGroup.Text.ToString & vbNewLine)
+                objStreamWriter.Write("CmbFind" & mKEY_KUGI & CmbZipGroup.Text & vbNewLine)
 
             Catch ex As Exception
 
