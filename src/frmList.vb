@@ -13,7 +13,7 @@ Public Class frmList
 
     Const mKEY_KUGI As String = ":"
     Private mUNDER_MARGIN As Integer = 55
-    Private mINTERVAL As Integer = COL_CHKZIPFILETIMEADD
+    Private mINTERVAL As Integer = 10
     Private mActiveForm As Boolean = False
     Private mChangeData As Boolean = False
     Private mReadData As Boolean = False
@@ -75,11 +75,11 @@ Public Class frmList
 
         LstSelect.Visible = False
         '…まだ表示しない。
-        LstSelect.Items.Add("当日")
-        LstSelect.Items.Add("年月")
-        LstSelect.Items.Add("乱数")
-        LstSelect.Items.Add("固定")
-        LstSelect.Items.Add("なし")
+        LstSelect.Items.Add(pMSG_PASSWORD_当日S)
+        LstSelect.Items.Add(pMSG_PASSWORD_年月S)
+        LstSelect.Items.Add(pMSG_PASSWORD_乱数S)
+        LstSelect.Items.Add(pMSG_PASSWORD_固定S)
+        LstSelect.Items.Add(pMSG_PASSWORD_なしS)
     End Sub
     Private Sub frmList_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         ' The grid is not built until the first Activated, so resizing before then does nothing.
@@ -285,7 +285,7 @@ Public Class frmList
         objImport.Visible = False
         objGrid.ReadOnly = False
         '-------------------------------------------
-        Dim strMSG As MsgBoxResult = MsgBoxResult.No
+        Dim ans As MsgBoxResult = MsgBoxResult.No
         Dim strMSG1 As String = ""
         Dim eRc As eRetCode = eRetCode.failed
 
@@ -293,8 +293,8 @@ Public Class frmList
         strMSG1 = strMSG1 & vbCrLf & "Exportファイルを他のコンピュータで取り込みすることが可能です."
         strMSG1 = strMSG1 & vbCrLf & "デスクトップに、ExportZipPassword.txtを作成します."
 
-        strMSG = MessageBox.Show(Me, strMSG1, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If strMSG = MsgBoxResult.Yes Then
+        ans = MessageBox.Show(Me, strMSG1, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If ans = MsgBoxResult.Yes Then
             ' DoEvents lets the message label paint before the export runs.
             lblMessage.Visible = True
             Application.DoEvents()
@@ -322,7 +322,7 @@ Public Class frmList
         ' UBound is 0 only for a single file. Dropping three files gives UBound 2, and the message
         ' shows 3.
         If UBound(strFileArray) <> 0 Then
-            strMSG1 = "複数ファイルは対象外です." & CStr(UBound(strFileArray) + 1).ToString
+            strMSG1 = "複数ファイルは対象外です." & CStr(UBound(strFileArray) + 1)
             MsgBox(strMSG1, MsgBoxStyle.Critical, "確認")
         Else
             strPathTrg = strFileArray(0)
@@ -330,7 +330,7 @@ Public Class frmList
 
             ' The file name is compared case-insensitively, and only ExportZipPassword.txt is
             ' accepted.
-            If LCase(strFileTrg) <> LCase("ExportZipPassword.txt") Then
+            If LCase(strFileTrg) <> LCase(pFILE_EXPORT) Then
                 strMSG1 = "ファイル名は、ExportZipPassword.txt"
                 strMSG1 = strMSG1 & vbCrLf & "以外は無効です."
                 MsgBox(strMSG1, MsgBoxStyle.Critical, "確認")
@@ -355,7 +355,7 @@ Public Class frmList
     End Sub
     Private Sub CmdRef_Click(sender As Object, e As EventArgs) Handles CmdRef.Click
         Dim strRtn As String = ""
-        strRtn = pOpenFileDialog("ExportZipPassword.txt", "txt", "")
+        strRtn = pOpenFileDialog(pFILE_EXPORT, "txt", "")
         If strRtn <> "" Then TxtFileImport.Text = strRtn
     End Sub
     Private Sub CmdReadDefine_Click(sender As Object, e As EventArgs) Handles CmdReadDefine.Click
@@ -371,7 +371,7 @@ Public Class frmList
         If pIn2String(TxtFileImport.Text, False, "", False) = "" Then
             MsgBox(strMSG1, MsgBoxStyle.Critical, "確認")
             TxtFileImport.Focus()
-        ElseIf LCase(pGetFilePathName2FileName(TxtFileImport.Text)) <> LCase("ExportZipPassword.txt") Then
+        ElseIf LCase(pGetFilePathName2FileName(TxtFileImport.Text)) <> LCase(pFILE_EXPORT) Then
             strMSG1 = "指定ファイルは、ExportZipPassword.txtではないようです."
             MsgBox(strMSG1, MsgBoxStyle.Critical, "確認")
             TxtFileImport.Focus()
@@ -624,10 +624,10 @@ Public Class frmList
                     strText1 = objFS.ReadLine()
                     ' The new-definition placeholder line and a line of exactly two spaces are not
                     ' definitions, so neither gets a grid row or a list entry.
-                    If strText1 = "<新規作成:圧縮名を変更してください.>" Then
+                    If strText1 = pMSG_NEW Then
                         Continue Do
                     End If
-                    If strText1 = "  " Then
+                    If strText1 = pMSG_NO Then
                         Continue Do
                     End If
 
@@ -730,17 +730,17 @@ Public Class frmList
         Dim strMSG As String = ""
         Dim infSetting As pinfZipSetting = Nothing
         Dim bolFlg As Boolean = False
-        Dim bolErrCol As Integer = 0
+        Dim intErrCol As Integer = 0
 
         For i = 0 To objGrid.RowCount - 1
-            strMSG1 = pIn2String(objGrid.Item(0, i).Value, False, "", False)
+            strMSG1 = pIn2String(objGrid.Item(COL_編集, i).Value, False, "", False)
             If strMSG1 = mMSG_変更 Then
                 bolFlg = False
 
                 ' Column 1 holds the definition name and is the save key. Rows are saved one by
                 ' one, so a failure on a later row leaves the earlier rows already saved and
                 ' marked 保存済.
-                strMSG2 = pIn2String(objGrid.Item(1, i).Value, False, "", False)  '定義名（キー）
+                strMSG2 = pIn2String(objGrid.Item(COL_定義名, i).Value, False, "", False)  '定義名（キー）
                 ' The last run time has no column: the stored one is kept.
                 pGetSaveZipName2SettingInfo(strMSG2, eGetSave.eGet, infSetting, False, "", False)
                 infSetting.txtListNo = pIn2String(objGrid.Item(COL_LISTNO, i).Value, False, "", False)
@@ -779,19 +779,19 @@ Public Class frmList
                 ' compares against the long name 固定パスワード, because the grid's short name 固定 has
                 ' already been turned back into the stored name above.
                 If infSetting.strPasswordSelect = "" Then
-                    bolErrCol = COL_PASSWORDSELECT
+                    intErrCol = COL_PASSWORDSELECT
                     strMSG = "パスワード作成ルールが未設定または正しくありません."
                     bolFlg = False
-                ElseIf infSetting.strPasswordSelect = "固定パスワード" And infSetting.TxtPassword = "" Then
-                    bolErrCol = COL_PASSWORDTEXT
+                ElseIf infSetting.strPasswordSelect = pMSG_PASSWORD_固定 And infSetting.TxtPassword = "" Then
+                    intErrCol = COL_PASSWORDTEXT
                     strMSG = "固定パスワードが未設定です."
                     bolFlg = False
                 ElseIf InStr(infSetting.TxtPassword, "@") > 0 Then
-                    bolErrCol = COL_PASSWORDTEXT
+                    intErrCol = COL_PASSWORDTEXT
                     strMSG = "パスワードには、@を使用することはできません."
                     bolFlg = False
                 ElseIf pisNGAscii(infSetting.txtPasswordHint) Then
-                    bolErrCol = COL_TXTPASSWORDHINT
+                    intErrCol = COL_TXTPASSWORDHINT
                     strMSG = "パスワードヒントに禁止文字が含まれています \/:*?""<>|"
                     bolFlg = False
                 Else
@@ -801,21 +801,21 @@ Public Class frmList
                 ' The offending cell is painted white on red and the loop stops. CmdUpDate_Click
                 ' only reloads the grid on ok, so the red cell stays visible for the user to fix.
                 If bolFlg = False Then
-                    objGrid.Item(bolErrCol, i).Style.ForeColor = Color.White
-                    objGrid.Item(bolErrCol, i).Style.BackColor = Color.Red
+                    objGrid.Item(intErrCol, i).Style.ForeColor = Color.White
+                    objGrid.Item(intErrCol, i).Style.BackColor = Color.Red
                     MsgBox(strMSG, MsgBoxStyle.Critical, "確認")
                     eRc = eRetCode.failed
                     Exit For
                 End If
                 eRc = pGetSaveZipName2SettingInfo(strMSG2, eGetSave.eSave, infSetting, False, "", False)
                 If eRc = eRetCode.failed Then
-                    objGrid.Item(0, i).Style.ForeColor = Color.White
-                    objGrid.Item(0, i).Style.BackColor = Color.Red
+                    objGrid.Item(COL_編集, i).Style.ForeColor = Color.White
+                    objGrid.Item(COL_編集, i).Style.BackColor = Color.Red
 
                     Exit For
                 End If
                 mbolGridEventsOn = True
-                objGrid.Item(0, i).Value = "保存済"
+                objGrid.Item(COL_編集, i).Value = "保存済"
                 mbolGridEventsOn = False
 
             End If
@@ -869,11 +869,11 @@ Public Class frmList
         objTbl11.Columns.Add("Display", GetType(String))
         objTbl11.Columns.Add("Value", GetType(String))
 
-        objTbl11.Rows.Add("当日", "当日")
-        objTbl11.Rows.Add("年月", "年月")
-        objTbl11.Rows.Add("乱数", "乱数")
-        objTbl11.Rows.Add("固定", "固定")
-        objTbl11.Rows.Add("なし", "なし")
+        objTbl11.Rows.Add(pMSG_PASSWORD_当日S, pMSG_PASSWORD_当日S)
+        objTbl11.Rows.Add(pMSG_PASSWORD_年月S, pMSG_PASSWORD_年月S)
+        objTbl11.Rows.Add(pMSG_PASSWORD_乱数S, pMSG_PASSWORD_乱数S)
+        objTbl11.Rows.Add(pMSG_PASSWORD_固定S, pMSG_PASSWORD_固定S)
+        objTbl11.Rows.Add(pMSG_PASSWORD_なしS, pMSG_PASSWORD_なしS)
 
         objCMB.DataPropertyName = "COL_" & COL_PASSWORDSELECT
         objCMB.Name = "COL_" & COL_PASSWORDSELECT
@@ -889,7 +889,7 @@ Public Class frmList
 
         objGrid.EditMode = DataGridViewEditMode.EditOnEnter
         objGrid.RowTemplate.Height = 25
-        objGrid.RowTemplate.MinimumHeight = mLEFT_MARGIN
+        objGrid.RowTemplate.MinimumHeight = 20
 
 
         objGrid.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
@@ -924,7 +924,7 @@ Public Class frmList
 
         objGrid.Columns.Add("COL_" & COL_TXTPASSWORDHINT.ToString, "Pﾋﾝﾄ文字列")
 
-        objGrid.Columns.Add("COL_" & COL_CHKSAVEFILELIST.ToString, "Pﾋﾝﾄ" & vbCrLf & "追加")
+        objGrid.Columns.Add("COL_" & COL_CHKPASSWORDHINT.ToString, "Pﾋﾝﾄ" & vbCrLf & "追加")
         objGrid.Columns.Add("COL_" & COL_CHKSAVEFILELIST.ToString, "ﾌｧｲﾙ一覧" & vbCrLf & "保存")
 
         objGrid.Columns.Add("COL_" & COL_SAVESETTINGFILE.ToString, "定義の存先")
@@ -933,17 +933,17 @@ Public Class frmList
         For Each aColumn In objGrid.Columns
             objGrid.Columns(aColumn.Index).ReadOnly = True
             Select Case aColumn.Index
-                Case 2
+                Case COL_LISTNO
                     objGrid.Columns(aColumn.Index).ReadOnly = False
-                Case 3
+                Case COL_GROUP
                     objGrid.Columns(aColumn.Index).ReadOnly = False
-                Case 4
+                Case COL_PASSWORDSELECT
                     objGrid.Columns(aColumn.Index).ReadOnly = False
-                Case 5
+                Case COL_PASSWORDTEXT
                     objGrid.Columns(aColumn.Index).ReadOnly = False
-                Case 13
+                Case COL_ZIPFILEHEADER
                     objGrid.Columns(aColumn.Index).ReadOnly = False
-                Case 15
+                Case COL_TXTPASSWORDHINT
                     objGrid.Columns(aColumn.Index).ReadOnly = False
 
             End Select
@@ -1030,8 +1030,8 @@ Public Class frmList
         Dim dblColsW_aft As Double = 0
         Dim strColsW_set As String = ""
         '------------------------------------------
-        Dim strVal As String
-        Dim strSys As String = ""
+        Dim strKey As String
+        Dim strVal As String = ""
 
         Dim strData As String = ""
         Dim strData1 As String = ""
@@ -1064,19 +1064,19 @@ Public Class frmList
                         i = InStr(strLine, mKEY_KUGI)
                         If i > 0 Then
                             ' The key keeps its colon. For "ZipDefineReplace:True", i is 17,
-                            ' strVal is "ZipDefineReplace:" and strSys is "True". Lines without a
+                            ' strKey is "ZipDefineReplace:" and strVal is "True". Lines without a
                             ' colon, such as the dashed header lines, are skipped.
-                            strVal = Mid(strLine, 1, i)
-                            strSys = Mid(strLine, i + 1)
+                            strKey = Mid(strLine, 1, i)
+                            strVal = Mid(strLine, i + 1)
                             ' Case-insensitive, so only "true" in any case turns the option on.
                             ' Any other value turns it off.
-                            If UCase(strSys) = "TRUE" Then
+                            If UCase(strVal) = "TRUE" Then
                                 bolData = True
                             Else
                                 bolData = False
                             End If
 
-                            Select Case strVal
+                            Select Case strKey
                                 Case "ZipDefineReplace" & mKEY_KUGI
                                     ChkImportReplace.Checked = bolData
 
