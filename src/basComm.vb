@@ -58,7 +58,7 @@ Module basComm
     '処理概要：Base64 エンコード
     '機能　　：strEncoding (例 "UTF-8") のバイト列を Base64 にする
     '---------------------------------------------------
-    Public Function pBase64Encord(ByVal strIn As String, ByVal strEncoding As String) As String
+    Public Function pBase64Encode(ByVal strIn As String, ByVal strEncoding As String) As String
         Dim bytIn As Byte() = System.Text.Encoding.GetEncoding(strEncoding).GetBytes(strIn)
         Return (Convert.ToBase64String(bytIn))
     End Function
@@ -67,7 +67,7 @@ Module basComm
     '処理概要：Base64 デコード
     '機能　　：Base64 を strEncoding (例 "UTF-8") の文字列に戻す
     '---------------------------------------------------
-    Public Function pBase64Decord(ByVal strIn As String, ByVal strEncoding As String) As String
+    Public Function pBase64Decode(ByVal strIn As String, ByVal strEncoding As String) As String
         Dim bytIn As Byte() = Convert.FromBase64String(strIn)
         Return (System.Text.Encoding.GetEncoding(strEncoding).GetString(bytIn))
     End Function

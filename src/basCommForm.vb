@@ -101,11 +101,11 @@ Module basCommForm
     '   機能        :   フォームのボタンを使用可 / 不可にする(パネル等の中も)
     '   Argment     :   bolOption1, bolOption2  呼び出し側は常に False, True を渡す(値は使わない)
     '----------------------------------------------------------------------
-    Public Sub pEnabledCommandBoutton(ByVal objParent As Control, ByVal bolEnabled As Boolean _
+    Public Sub pEnabledCommandButton(ByVal objParent As Control, ByVal bolEnabled As Boolean _
                                     , Optional ByVal bolOption1 As Boolean = False, Optional ByVal bolOption2 As Boolean = False)
         For Each objControl As Control In objParent.Controls
             If TypeOf objControl Is Button Then objControl.Enabled = bolEnabled
-            If objControl.HasChildren Then pEnabledCommandBoutton(objControl, bolEnabled)
+            If objControl.HasChildren Then pEnabledCommandButton(objControl, bolEnabled)
         Next
     End Sub
 

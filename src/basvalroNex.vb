@@ -59,7 +59,7 @@ Module basvalroNex
     ''' Flag line. A PASSWORD line read after it is Base64-decoded, and one read before it is taken
     ''' as plain text.
     ''' </summary>
-    Public Const KEY_PASSWORD_ENCOED As String = "ABCDEF" & mKEY_KUGI 'パスワードEncoding
+    Public Const KEY_PASSWORD_ENCODED As String = "ABCDEF" & mKEY_KUGI 'パスワードEncoding
     Public Const KEY_PASSWORD As String = "PASSWORD" & mKEY_KUGI
     Public Const KEY_PASSWORD_00 As String = "PASSWORD_00" & mKEY_KUGI
     Public Const KEY_PASSWORD_01 As String = "PASSWORD_01" & mKEY_KUGI
@@ -118,7 +118,6 @@ Module basvalroNex
     '定義ファイルのパスを作成しファイル名称を追加する
     Public Function pGetFileName2DefineList() As String
         Dim strRet As String = basFile.pAdd_PathFile(basFile.pGetPath2GalratecAppExeRoute, basFile.pGetApp2RouteName)
-        strRet = basFile.pAdd_PathFile(basFile.pGetPath2GalratecAppExeRoute, basFile.pGetApp2RouteName)
         basFile.pCreatePath(strRet)
         Return basFile.pAdd_PathFile(strRet, pFILE_ZIPDEFINELIST)
     End Function
@@ -126,17 +125,14 @@ Module basvalroNex
     '作成する圧縮名称からパスを作成する
     Public Function pGetZipName2Path(strArcName As String, Optional bolCreatePath As Boolean = True) As String
         Dim strRet As String = pGetZipPathSetting()
-        Dim strName As String = ""
-        strName = strArcName
-        strRet = basFile.pAdd_PathFile(strRet, strName)
+        strRet = basFile.pAdd_PathFile(strRet, strArcName)
         If bolCreatePath Then basFile.pCreatePath(strRet)
         Return (strRet)
     End Function
 
     '圧縮するフォルダの情報を保存するフォルダ情報を取得する
     Public Function pGetZipPathSetting() As String
-        Dim StrRet As String = basFile.pGetPath2GalratecAppExeRoute
-        Return basFile.pAdd_PathFile(StrRet, pPATH_SETTING)
+        Return basFile.pAdd_PathFile(basFile.pGetPath2GalratecAppExeRoute, pPATH_SETTING)
     End Function
 
     '圧縮名称に対応する情報を保存する。
@@ -197,7 +193,7 @@ Module basvalroNex
                     ' "". Continue Do then reaches the Until test, which ends the loop.
                     If strRead = "" Then Continue Do
 
-                    nPos = InStr(strRead, ":")
+                    nPos = InStr(strRead, mKEY_KUGI)
                     If nPos <= 0 Then Continue Do
 
                     ' Only the first colon splits the line, so values may contain colons, e.g.
@@ -216,13 +212,13 @@ Module basvalroNex
                     Select Case strKugi
                         Case (strDefine & KEY_DEFINENAME)
                             infSet.DefineName = strfileInfo
-                        Case (strDefine & KEY_PASSWORD_ENCOED)
+                        Case (strDefine & KEY_PASSWORD_ENCODED)
                             bolUnicode = True
                         Case (strDefine & KEY_PASSWORD)
                             If bolUnicode = False Then
                                 infSet.TxtPassword = strfileInfo
                             Else
-                                infSet.TxtPassword = basComm.pBase64Decord(strfileInfo, "UTF-8")
+                                infSet.TxtPassword = basComm.pBase64Decode(strfileInfo, "UTF-8")
                             End If
                         Case (strDefine & KEY_PASSWORDSELECT)
                             infSet.strPasswordSelect = strfileInfo
@@ -292,12 +288,12 @@ Module basvalroNex
 
                 cWrite.WriteLine(strDefine + KEY_DEFINENAME + strZipDefineName)
                 ' Must stay above the PASSWORD line so the reader knows to decode it.
-                cWrite.WriteLine(strDefine + KEY_PASSWORD_ENCOED + bolUnicode.ToString)
-                cWrite.WriteLine(strDefine + KEY_PASSWORD_00 + basComm.pBase64Encord(basComm.pGetUserName(), "UTF-8"))
-                cWrite.WriteLine(strDefine + KEY_PASSWORD_01 + basComm.pBase64Encord(Now.ToString("yyyyMMddHHmmss"), "UTF-8"))
+                cWrite.WriteLine(strDefine + KEY_PASSWORD_ENCODED + bolUnicode.ToString)
+                cWrite.WriteLine(strDefine + KEY_PASSWORD_00 + basComm.pBase64Encode(basComm.pGetUserName(), "UTF-8"))
+                cWrite.WriteLine(strDefine + KEY_PASSWORD_01 + basComm.pBase64Encode(Now.ToString("yyyyMMddHHmmss"), "UTF-8"))
                 ' A string field left Nothing (its key missing from the file read) is written empty.
-                cWrite.WriteLine(strDefine + KEY_PASSWORD + basComm.pBase64Encord(basComm.pIn2String(infSet.TxtPassword, False, "", False), "UTF-8"))
-                cWrite.WriteLine(strDefine + KEY_PASSWORD_02 + basComm.pBase64Encord(basComm.pGetComputerName(), "UTF-8"))
+                cWrite.WriteLine(strDefine + KEY_PASSWORD + basComm.pBase64Encode(basComm.pIn2String(infSet.TxtPassword, False, "", False), "UTF-8"))
+                cWrite.WriteLine(strDefine + KEY_PASSWORD_02 + basComm.pBase64Encode(basComm.pGetComputerName(), "UTF-8"))
                 cWrite.WriteLine(strDefine + KEY_PASSWORDSELECT + basComm.pIn2String(infSet.strPasswordSelect, False, "", False))
                 cWrite.WriteLine(strDefine + KEY_CHKPASSWORDFILETEXT + infSet.ChkPasswordFileText.ToString)
                 cWrite.WriteLine(strDefine + KEY_CHKPASSWORDTEXTADD + infSet.ChkAddComment.ToString)
@@ -443,7 +439,6 @@ Module basvalroNex
         Dim strInfo As String = ""
         Dim nLen As Integer = -1
         Dim nPos As Integer = 0
-        nLen = -1
         ReDim rDefineName(0)
 
         If System.IO.File.Exists(strFile) = False Then
@@ -456,7 +451,7 @@ Module basvalroNex
                 Do
                     strRead = rsFileInfo.ReadLine()
                     If strRead = "" Then Continue Do
-                    nPos = InStr(strRead, ":")
+                    nPos = InStr(strRead, mKEY_KUGI)
                     If nPos <= 0 Then Continue Do
 
                     strKugi = Mid(strRead, 1, nPos)

@@ -23,7 +23,7 @@ Partial Public Class frmZipPassword
         Dim strPath As String = pGetPath2GalratecAppExeRoute()
         Dim strMsg As String = ""
         Dim strPasswordFile As String = ""
-        strPasswordFile = pAdd_PathFile(strPath, "PasswordComment.txt")
+        strPasswordFile = pAdd_PathFile(strPath, pFILE_COMMENT)
 
         If System.IO.File.Exists(strPasswordFile) = False Then
             Dim objStreamWrite As New System.IO.StreamWriter(strPasswordFile, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
@@ -70,13 +70,13 @@ Partial Public Class frmZipPassword
         If CmdSendToArc.Text = mMSG_SETSENDTOARC Then
             ' The Send To entry is named with a leading "-" plus the definition name and gets
             ' "/P:" plus the name as its argument; deletion uses the same "-" name.
-            pRetVal = pCreateApp2SendTo("-" & CmbZipNm.Text, "/P:" & CmbZipNm.Text)
+            pRetVal = pCreateApp2SendTo(mMSG_SENDTOHEADER & CmbZipNm.Text, "/P:" & CmbZipNm.Text)
             If pRetVal = eRetCode.ok Then
                 CmdSendToArc.Text = mMSG_DELSENDTOARC
                 CmdSendToArc.BackColor = CmdClose.BackColor
             End If
         Else
-            pRetVal = pDelApp2SendTo("-" & CmbZipNm.Text)
+            pRetVal = pDelApp2SendTo(mMSG_SENDTOHEADER & CmbZipNm.Text)
             If pRetVal = eRetCode.ok Then
                 CmdSendToArc.Text = mMSG_SETSENDTOARC
                 CmdSendToArc.BackColor = CmdSaveSetting.BackColor
@@ -96,14 +96,14 @@ Partial Public Class frmZipPassword
         End If
 
         ' FreeZip is the fallback definition used by the batch run, so it must remain.
-        If CmbZipNm.Text = "FreeZip" Then
+        If CmbZipNm.Text = pMSG_FREE Then
             strMsg = "FreeZipは削除できません."
             MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
             Exit Sub
         End If
 
-        If CmbZipNm.Text = "<新規作成:圧縮名を変更してください.>" Then
-            strMsg = "<新規作成:圧縮名を変更してください.>は削除できません."
+        If CmbZipNm.Text = pMSG_NEW Then
+            strMsg = pMSG_NEW & "は削除できません."
             MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
             Exit Sub
         End If
@@ -120,9 +120,9 @@ Partial Public Class frmZipPassword
 
             Try
                 'Send Toにある場合は削除
-                pRetVal = pChkApp2SendTo("-" & CmbZipNm.Text)
+                pRetVal = pChkApp2SendTo(mMSG_SENDTOHEADER & CmbZipNm.Text)
                 If pRetVal = eRetCode.ok Then
-                    pRetVal = pDelApp2SendTo("-" & CmbZipNm.Text)
+                    pRetVal = pDelApp2SendTo(mMSG_SENDTOHEADER & CmbZipNm.Text)
                 End If
 
                 'Zip名定義パスの削除
@@ -164,25 +164,24 @@ Partial Public Class frmZipPassword
     End Sub
 
     Private Sub CmdSaveSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdSaveSetting.Click
-        Dim e_ret As eRetCode
 
         If ChkForm("") = eRetCode.failed Then
             Exit Sub
         End If
 
-        e_ret = StartZip(True, True, True, "")
+        Call StartZip(True, True, True, "")
 
     End Sub
 
     Private Sub CmdSendToExtend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdSendToExtend.Click
         If CmdSendToExtend.Text = mMSG_SETSENDTOARCEXTEND Then
 
-            pRetVal = pCreateApp2SendTo("-探して圧縮", "/P:探して圧縮")
+            pRetVal = pCreateApp2SendTo(mMSG_SENDTOHEADER & mMSG_SENDTOEXTEND_TEXT, "/P:" & mMSG_SENDTOEXTEND_TEXT)
             If pRetVal = eRetCode.ok Then
                 CmdSendToExtend.Text = mMSG_DELSENDTOARCEXTEND
             End If
         Else
-            pRetVal = pDelApp2SendTo("-探して圧縮")
+            pRetVal = pDelApp2SendTo(mMSG_SENDTOHEADER & mMSG_SENDTOEXTEND_TEXT)
             If pRetVal = eRetCode.ok Then
                 CmdSendToExtend.Text = mMSG_SETSENDTOARCEXTEND
             End If
@@ -414,7 +413,7 @@ Partial Public Class frmZipPassword
         'ComBox追加-前回との拡張子が異なる場合のみ
         pAddComboBoxItem(CmbFileExtend.Text, CmbFileExtend, True, False, False)
         'イベント：コマンドボタン使用不可
-        pEnabledCommandBoutton(Me, False, False, True)
+        pEnabledCommandButton(Me, False, False, True)
 
         Call FindFile(True)
 
@@ -426,10 +425,10 @@ Partial Public Class frmZipPassword
 
             ' Resets the combo to the same two-space value ZipTransaction uses between files,
             ' instead of leaving the last matched definition.
-            CmbZipNm.Text = "  "
+            CmbZipNm.Text = pMSG_NO
         End If
         'イベント：コマンドボタン使用可
-        pEnabledCommandBoutton(Me, True, False, True)
+        pEnabledCommandButton(Me, True, False, True)
     End Sub
 
     Private Sub CmdClearAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdClearAll.Click
@@ -524,10 +523,10 @@ Partial Public Class frmZipPassword
             Application.DoEvents()
 
             For j = 0 To UBound(infChkFile)
-                ' Each entry is "name<TAB>full path", for example "report.csv" & Chr(9) &
+                ' Each entry is "name<TAB>full path", for example "report.csv" & vbTab &
                 ' "C:\data\report.csv"; ZipTransaction splits on the tab and expects exactly two
                 ' parts.
-                strBuf = infChkFile(j).Name & Chr(9) & infChkFile(j).FullName
+                strBuf = infChkFile(j).Name & vbTab & infChkFile(j).FullName
                 LstFolderFile.Items.Add(strBuf)
             Next
 
@@ -598,7 +597,7 @@ Partial Public Class frmZipPassword
 
         pAddTextCRLF(strLogBody, "")
 
-        strLogLine = "No :" & pAddRightSpace("ファイル名", 39) & Chr(9) & pAddRightSpace("定義名", 20) & Chr(9) & "Zipファイル名" & vbCrLf & "---------------------------------------------------------------------------------------------------------------"
+        strLogLine = "No :" & pAddRightSpace("ファイル名", 39) & vbTab & pAddRightSpace("定義名", 20) & vbTab & "Zipファイル名" & vbCrLf & "---------------------------------------------------------------------------------------------------------------"
         pAddTextCRLF(strLogBody, strLogLine)
 
         '全リスト用定義名は１件
@@ -612,12 +611,12 @@ Partial Public Class frmZipPassword
 
         For i = 0 To LstFolderFile.Items.Count - 1
             bolFind = False
-            strBuf = Split(LstFolderFile.Items(i), Chr(9))
+            strBuf = Split(LstFolderFile.Items(i), vbTab)
 
             ' Entries without exactly one tab are skipped and do not appear in the log.
             If UBound(strBuf) = 1 Then
                 'Zip名は、LIsitBoxとは別物に切り替える
-                CmbZipNm.Text = "  "
+                CmbZipNm.Text = pMSG_NO
                 ' Both the file name and each definition name are lowercased and narrowed from
                 ' full-width to half-width, so matching ignores case and width; "ＲｅｐｏｒｔＡ.csv"
                 ' matches definition "reporta".
@@ -650,7 +649,7 @@ Partial Public Class frmZipPassword
                 ' Unmatched files fall back to FreeZip, which is why CmdDel_Click refuses to
                 ' delete that definition.
                 If bolFind = False Then
-                    CmbZipNm.Text = "FreeZip"
+                    CmbZipNm.Text = pMSG_FREE
                 End If
 
                 LstFile.Items.Clear()
@@ -685,8 +684,8 @@ Partial Public Class frmZipPassword
                     End If
                 End If
 
-                If CmbZipNm.Text = "FreeZip" Then
-                    TxtHeaderAdd.Text = "FreeZip" & "-" & TxtHeaderAdd.Text
+                If CmbZipNm.Text = pMSG_FREE Then
+                    TxtHeaderAdd.Text = pMSG_FREE & "-" & TxtHeaderAdd.Text
                 End If
 
                 Call StartZip(False, False, False, "重複" & Format(i, "00"))
@@ -698,7 +697,7 @@ Partial Public Class frmZipPassword
                 strHeader = strHeader & strBuf(0) & ".zip"
 
                 'ログ情報の追加
-                pAddTextCRLF(strLogBody, Format(i + 1, "000") & ":" & pAddRightSpace(strBuf(0), 40) & Chr(9) & pAddRightSpace(CmbZipNm.Text, 20) & Chr(9) & strHeader)
+                pAddTextCRLF(strLogBody, Format(i + 1, "000") & ":" & pAddRightSpace(strBuf(0), 40) & vbTab & pAddRightSpace(CmbZipNm.Text, 20) & vbTab & strHeader)
 
             End If
         Next

@@ -19,7 +19,7 @@ Partial Public Class frmZipPassword
     Private Sub ChkZipFileSetting()
         Dim strSetPath As String = pGetZipPathSetting()
         Dim pinfList() As pinfFile = Nothing
-        Dim doubl As Double = Nothing
+        Dim dblSize As Double = Nothing
         Dim strEx As String = "ini"
         Dim i As Integer = Nothing
         Dim intZip As Integer = Nothing
@@ -27,7 +27,7 @@ Partial Public Class frmZipPassword
         Dim bolCheck As Boolean = Nothing
         Dim strDelList() As String = Nothing
         Dim intDelCnt As Integer = -1
-        Dim strDefineName As String = lblMessage.Text.ToString()
+        Dim strLblMessage As String = lblMessage.Text
 
         Dim fileDel As String = pGetFileName2DefineList()
 
@@ -39,7 +39,7 @@ Partial Public Class frmZipPassword
         ReDim strDelList(0)
 
         '   ファイルのチェックを行い、ファイルの存在を確認
-        pRetVal = pGetPath2FileList(strSetPath, pinfList, doubl, True, strEx, False, True, Me.lblMessageFind, Date.MinValue)
+        pRetVal = pGetPath2FileList(strSetPath, pinfList, dblSize, True, strEx, False, True, Me.lblMessageFind, Date.MinValue)
         ' If listing the definition files fails while the combo still has names, the saved name
         ' list is deleted and the names are loaded again.
         If pRetVal = eRetCode.failed Then
@@ -85,10 +85,10 @@ Partial Public Class frmZipPassword
             Select Case CmbZipNm.Items(intZip).ToString()
                 ' The new-entry placeholder and the two-space entry have no definition file, so
                 ' they are always kept.
-                Case "<新規作成:圧縮名を変更してください.>"
+                Case pMSG_NEW
                     bolCheck = True
                     GoTo ChkZipFileSettingNext
-                Case "  "
+                Case pMSG_NO
                     bolCheck = True
                     GoTo ChkZipFileSettingNext
                 Case Else
@@ -123,7 +123,7 @@ ChkZipFileSettingEnd:
 ChkZipFileSettingErr:
         ' Both the normal path and the failure path end here, restoring the label text saved on
         ' entry and clearing mbolClear.
-        lblMessage.Text = strDefineName
+        lblMessage.Text = strLblMessage
 
         mbolClear = False
 
@@ -237,11 +237,10 @@ getSaveFileExtendEnd:
     ''' The log is always a file named mFILE_LOG in the folder from pGetAppPath.
     ''' </summary>
     Private Function GetLogFileFull() As String
-        Dim logFile As String = pGetAppPath()
-        Return pAdd_PathFileNet(logFile, mFILE_LOG)
+        Return pAdd_PathFileNet(pGetAppPath(), mFILE_LOG)
     End Function
 
-    Private Sub OutPugToLogFile(ByVal bolErr As Boolean)
+    Private Sub OutPutToLogFile(ByVal bolErr As Boolean)
         Dim strMsg As String = ""
         Dim intCnt As Integer = 0
         Dim logFileFull As String = ""

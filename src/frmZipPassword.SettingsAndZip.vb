@@ -63,10 +63,10 @@ Partial Public Class frmZipPassword
         Dim infZipSetting As New pinfZipSetting
 
         ' A name of two spaces ends the method without loading or saving anything.
-        If pIn2String(CmbZipNm.Text, False, "", False) = "  " Then Exit Sub
+        If pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NO Then Exit Sub
 
         ' The new-entry placeholder is never loaded or saved as a definition name.
-        If pIn2String(CmbZipNm.Text, False, "", False) = "<新規作成:圧縮名を変更してください.>" Then
+        If pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NEW Then
             Exit Sub
         End If
 
@@ -123,13 +123,13 @@ Partial Public Class frmZipPassword
 
             ' For "FreeZip" the [送る] lookup is skipped, so the button keeps its current text and
             ' colour.
-            If Me.CmbZipNm.Text = "FreeZip" Then
+            If Me.CmbZipNm.Text = pMSG_FREE Then
                 Me.CmdSendToArc.Visible = True
             Else
                 Me.CmdSendToArc.Visible = True
                 ' The [送る] entry is looked up under the definition name with a leading "-". The
                 ' button then offers delete or register, coloured like Close or Save.
-                pRetVal = pChkApp2SendTo("-" & Me.CmbZipNm.Text)
+                pRetVal = pChkApp2SendTo(mMSG_SENDTOHEADER & Me.CmbZipNm.Text)
                 If pRetVal = eRetCode.ok Then
                     Me.CmdSendToArc.Text = mMSG_DELSENDTOARC
                     Me.CmdSendToArc.BackColor = Me.CmdClose.BackColor
@@ -221,9 +221,9 @@ Partial Public Class frmZipPassword
         Dim bolAny As Boolean
         Dim bolChange As Boolean
 
-        If pIn2String(CmbZipNm.Text, False, "", False) = "  " Then Exit Sub
+        If pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NO Then Exit Sub
 
-        If pIn2String(CmbZipNm.Text, False, "", False) = "<新規作成:圧縮名を変更してください.>" Then
+        If pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NEW Then
             Exit Sub
         End If
 
@@ -247,7 +247,7 @@ Partial Public Class frmZipPassword
 
                             '文字列中に":"があったらフィールド毎に分割する.
                             'デリミタは　:(コロンのつもり)
-                            pos = InStr(strDataPut, ":")
+                            pos = InStr(strDataPut, mKEY_KUGI)
                             If pos > 0 Then
                                 ' The keyword keeps its colon, so "SUBFOLDER:True" splits into
                                 ' "SUBFOLDER:" and "True". The value is everything after the first
@@ -300,7 +300,7 @@ Partial Public Class frmZipPassword
                 ' matches neither setting and it is ignored.
                 objStreamWriter.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
                 objStreamWriter.WriteLine("------------------------------------------------------")
-                objStreamWriter.Write("SETPASSWORDEXCEL:" & CmbFileExtend.Text.ToString & vbCrLf)
+                objStreamWriter.Write("SETPASSWORDEXCEL:" & CmbFileExtend.Text & vbCrLf)
                 objStreamWriter.Write("SUBFOLDER:" & ChkFolderSub.Checked.ToString & vbCrLf)
             Catch ex As Exception
             Finally
@@ -342,7 +342,7 @@ Partial Public Class frmZipPassword
         Dim strPathGalratecTemp As String = ""
         Dim strPasswordHint As String = pIn2String(txtPasswordHint.Text, False, "", False)
         Dim bolPasswordHint As Boolean = ChkPasswordHint.Checked
-        Dim stmPasswordHint As Boolean = False
+        Dim bolPasswordNon As Boolean = False
         Dim strPiPassword As String = ""
         Dim strPathTemp As String = pGetPath2Temp()
         Dim strPathZipFileOrg As String = ""
@@ -365,7 +365,7 @@ Partial Public Class frmZipPassword
         System.Windows.Forms.Application.DoEvents()
 
         strPathGalratecTemp = pGetPath2AppTemp()
-        strPathGalratecTemp = pAdd_PathFile(strPathGalratecTemp, "ZipTempTemp")
+        strPathGalratecTemp = pAdd_PathFile(strPathGalratecTemp, pPATH_TEMP)
         pCreatePath(strPathGalratecTemp)
 
         LogAdd("-----処理開始-----", True)
@@ -383,7 +383,7 @@ Partial Public Class frmZipPassword
 
         Call ShowlblMessage(True, "圧縮処理中です...")
 
-        Call pEnabledCommandBoutton(Me, False, False, True)
+        Call pEnabledCommandButton(Me, False, False, True)
 
         ' Settings are saved before any zipping, so the definition is stored even when the file
         ' list is empty or zipping fails.
@@ -396,7 +396,7 @@ Partial Public Class frmZipPassword
 
         ' This return also guards the later LstFile.Items(0) reads, which need at least one item.
         If LstFile.Items.Count = 0 Or bolSaveSettingOnly = True Then
-            Call pEnabledCommandBoutton(Me, True, False, True)
+            Call pEnabledCommandButton(Me, True, False, True)
             Me.lblMessageStatus.Text = ""
             Call ShowlblMessage(False, "圧縮処理中です...")
             LstLog.Visible = False
@@ -428,26 +428,26 @@ Partial Public Class frmZipPassword
 
         strSelectAny = pIn2String(CmbPassword.Text, False, "", False)
 
-        If strSelectAny = "当日日付をパスワードにする(yyyymmdd)" Then
+        If strSelectAny = pMSG_PASSWORD_当日 Then
             '当日日付をパスワードにする
             strPasswordZip = Now.ToString("yyyyMMdd")
-        ElseIf strSelectAny = "年月をパスワードにする(yyyymm)" Then
+        ElseIf strSelectAny = pMSG_PASSWORD_年月 Then
             '年月をパスワードにする
             strPasswordZip = Now.ToString("yyyyMM")
-        ElseIf strSelectAny = "乱数によりパスワードを作成する" Then
+        ElseIf strSelectAny = pMSG_PASSWORD_乱数 Then
             '乱数によりパスワードを作成する
             strPasswordZip = pCreatePassword2Random(7)
             ' The random password is written into the note file beside the archive.
             ChkPasswordFileText.Checked = True
-        ElseIf strSelectAny = "固定パスワード" Then
+        ElseIf strSelectAny = pMSG_PASSWORD_固定 Then
             strPasswordZip = Trim(TxtPassword.Text)
-        ElseIf strSelectAny = "固定パスワード + 年月(yyyymm)" Then
+        ElseIf strSelectAny = pMSG_PASSWORD_固定年月 Then
             strPasswordZip = Trim(TxtPassword.Text) + Now.ToString("yyyyMM")
-        ElseIf strSelectAny = "固定パスワード + 当日(yyyymmdd)" Then
+        ElseIf strSelectAny = pMSG_PASSWORD_固定当日 Then
             strPasswordZip = Trim(TxtPassword.Text) + Now.ToString("yyyyMMdd")
-        ElseIf strSelectAny = "パスワードをつけない" Then
+        ElseIf strSelectAny = pMSG_PASSWORD_なし Then
             ' The password stays "" here. This flag alone selects the command without -P.
-            stmPasswordHint = True
+            bolPasswordNon = True
         Else
             ' An unknown selection also produces an archive without a password.
             strPasswordZip = ""
@@ -511,12 +511,12 @@ Partial Public Class frmZipPassword
         End If
 
         '当日日付をパスワードにする(yyyymmdd)を選択している場合にはファイル名に追加する
-        If strSelectAny = "当日日付をパスワードにする(yyyymmdd)" Then
+        If strSelectAny = pMSG_PASSWORD_当日 Then
             strPathPutFile = pGetFileName2NoExtend(strPathPutFile)
             strPathPutFile = strPathPutFile & "_" & Format(Now, "yyyyMMdd") & ".zip"
             '年月をパスワードにする(yyyymm)を選択している場合にはファイル名に追加する
 
-        ElseIf strSelectAny = "年月をパスワードにする(yyyymm)" Then
+        ElseIf strSelectAny = pMSG_PASSWORD_年月 Then
             strPathPutFile = pGetFileName2NoExtend(strPathPutFile)
             strPathPutFile = strPathPutFile & "_" & Format(Now, "yyyyMM") & ".zip"
         End If
@@ -680,7 +680,7 @@ Partial Public Class frmZipPassword
 
             End If
             ' The "no password" choice and an empty password both build the command without -P.
-            If strPasswordZip = "" Or stmPasswordHint = True Then
+            If strPasswordZip = "" Or bolPasswordNon = True Then
                 strArgLine = "-g -q " & strPathPutFile & " """ & strTargetFile & """"
             Else
                 strArgLine = "-r -q -P """ & strPasswordZip & """ " & strPathPutFile & " """ & strTargetFile & """"
@@ -753,7 +753,7 @@ Partial Public Class frmZipPassword
         ' Shift-JIS, like the comment template read below.
         If ChkPasswordFileText.Checked = True Then
             If ChkAddComment.Checked = True Then
-                strArgLine = pAdd_PathFile(strPathGalratecAppExe, "PasswordComment.txt")
+                strArgLine = pAdd_PathFile(strPathGalratecAppExe, pFILE_COMMENT)
 
                 If System.IO.File.Exists(strArgLine) = False Then
                 Else
@@ -828,7 +828,7 @@ Partial Public Class frmZipPassword
         LogAdd("zip:" & strPathZipFile, False)
         LogAdd("-----------------------------", False)
 
-        Call pEnabledCommandBoutton(Me, True, False, True)
+        Call pEnabledCommandButton(Me, True, False, True)
         Me.lblMessageStatus.Text = ""
         Call ShowlblMessage(False, "圧縮処理中です...")
 
@@ -838,7 +838,7 @@ Partial Public Class frmZipPassword
 
         LogAdd("-----処理終了-----", True)
 
-        Call OutPugToLogFile(mZipError)
+        Call OutPutToLogFile(mZipError)
         Call DelZipTempFile()
         ' The finish time is saved only when bolSaveSetting is True. Otherwise it is shown but
         ' lost on the next load.
@@ -864,10 +864,10 @@ Ending:
 
         LogAdd("-----処理終了-----", True)
 
-        Call OutPugToLogFile(mZipError)
+        Call OutPutToLogFile(mZipError)
 
         Call DelZipTempFile()
-        Call pEnabledCommandBoutton(Me, True, False, True)
+        Call pEnabledCommandButton(Me, True, False, True)
         Me.lblMessageStatus.Text = ""
         Call ShowlblMessage(False, "圧縮処理中です...")
 

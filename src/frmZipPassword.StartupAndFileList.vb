@@ -51,7 +51,7 @@ Partial Public Class frmZipPassword
         Else
             '現行(送るに@定義がない場合)
         End If
-        basComm.pRetVal = basFileForm.pChkApp2SendTo("-" & mMSG_SENDTOEXTEND_TEXT)
+        basComm.pRetVal = basFileForm.pChkApp2SendTo(mMSG_SENDTOHEADER & mMSG_SENDTOEXTEND_TEXT)
         If basComm.pRetVal = basComm.eRetCode.failed Then
             CmdSendToExtend.Text = mMSG_SETSENDTOARCEXTEND
         Else
@@ -85,8 +85,8 @@ Partial Public Class frmZipPassword
 
         Dim aryComLine As String()
         Dim Idx As Integer = 0
-        Dim strZipNm As String = "FreeZip"
-        Dim strPrevZipNm As String = ""
+        Dim strZipNm As String = pMSG_FREE
+        Dim strFirstFileNm As String = ""
         Dim strCmbZipNm As String = ""
         Dim bolSendToStart As Boolean = False
 
@@ -96,7 +96,7 @@ Partial Public Class frmZipPassword
 
         basCommForm.pShowMessageLabel(Me, lblMessage, True, "準備中です...", 3)
 
-        Call basCommForm.pEnabledCommandBoutton(Me, False, False, True)
+        Call basCommForm.pEnabledCommandButton(Me, False, False, True)
 
         '引数を使用してファイルをドロップした場合(ダブルクリック)
         If UBound(aryComLine) >= 1 Then '引数はEXEを含めている為1以上で...
@@ -113,7 +113,7 @@ Partial Public Class frmZipPassword
             Else
                 '引数を使って処理の場合
                 mbolSendToStart = True
-                CmbZipNm.Text = "FreeZip"
+                CmbZipNm.Text = pMSG_FREE
 
                 Me.Focus()
 
@@ -142,8 +142,8 @@ Partial Public Class frmZipPassword
                     If LstFile.Items.Count >= 1 Then
                         ' Only the first argument file decides which definition is used; the other
                         ' files follow it into the same archive.
-                        strPrevZipNm = LCase(basFile.pGetFilePathName2FileName(LstFile.Items(0)))  '最初の対象からファイル名を取得
-                        strPrevZipNm = StrConv(strPrevZipNm, VbStrConv.Narrow)
+                        strFirstFileNm = LCase(basFile.pGetFilePathName2FileName(LstFile.Items(0)))  '最初の対象からファイル名を取得
+                        strFirstFileNm = StrConv(strFirstFileNm, VbStrConv.Narrow)
 
                         '一致する定義を探す
                         For Idx = CmbZipNm.Items.Count - 1 To 0 Step -1
@@ -155,7 +155,7 @@ Partial Public Class frmZipPassword
                             ' Substring match on the lower-cased, narrowed name. For example, the
                             ' definition "report" matches the first file "Monthly_ＲＥＰＯＲＴ.xlsx",
                             ' because StrConv turns the full-width letters into "report".
-                            If InStr(strPrevZipNm, strCmbZipNm) > 0 Then '一致した圧縮ファイル名
+                            If InStr(strFirstFileNm, strCmbZipNm) > 0 Then '一致した圧縮ファイル名
                                 Me.CmbZipNm.Text = Me.CmbZipNm.Items(Idx)
                                 bolSendToStart = True
                                 Exit For
@@ -217,7 +217,7 @@ Partial Public Class frmZipPassword
 
         basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
 
-        Call basCommForm.pEnabledCommandBoutton(Me, True, False, True)
+        Call basCommForm.pEnabledCommandButton(Me, True, False, True)
 
     End Sub
     '---------------------------------------------------
@@ -358,7 +358,7 @@ Partial Public Class frmZipPassword
 
         If basComm.pIn2String(CmbZipNm.Text, False, "", False) = "" Then
 
-        ElseIf basComm.pIn2String(CmbZipNm.Text, False, "", False) = "<新規作成:圧縮名を変更してください.>" Then
+        ElseIf basComm.pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NEW Then
             Call FormIni()
         Else
             Call GetSaveZipFileSetting(basComm.eGetSave.eGet)
@@ -369,7 +369,7 @@ Partial Public Class frmZipPassword
 
             ' Per-definition "Send to" entries use "-" plus the definition name. The button text
             ' and colour show whether one exists.
-            basComm.pRetVal = basFileForm.pChkApp2SendTo("-" & CmbZipNm.Text)
+            basComm.pRetVal = basFileForm.pChkApp2SendTo(mMSG_SENDTOHEADER & CmbZipNm.Text)
             If basComm.pRetVal = basComm.eRetCode.failed Then
                 Me.CmdSendToArc.Text = mMSG_SETSENDTOARC
                 Me.CmdSendToArc.BackColor = Me.CmdSaveSetting.BackColor
@@ -483,8 +483,7 @@ Partial Public Class frmZipPassword
     '---------------------------------------------------
     Private Sub objMenuDelAll_Click(sender As Object, e As EventArgs) Handles objMenuDelAll.Click
         Dim strMsg As String
-        ' 7 is MsgBoxResult.No, so the list stays unless Yes is chosen.
-        Dim CmdRet As Integer = 7
+        Dim CmdRet As Integer = MsgBoxResult.No
 
         strMsg = "ファイルリストをクリアします."
 
@@ -512,16 +511,16 @@ Partial Public Class frmZipPassword
         If basComm.pIn2String(CmbZipNm.Text, False, "", False) = "" Then
             rMsg = "圧縮ファイルの定義名が未設定です."
             CmbZipNm.Focus()
-        ElseIf basComm.pIn2String(CmbZipNm.Text, False, "", False) = "<新規作成:圧縮名を変更してください.>" Then
+        ElseIf basComm.pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NEW Then
             rMsg = "圧縮ファイルの定義名を設定して下さい."
             CmbZipNm.Focus()
-        ElseIf basComm.pIn2String(LCase(CmbZipNm.Text), False, "", False) = "extend" Then
+        ElseIf basComm.pIn2String(LCase(CmbZipNm.Text), False, "", False) = pMSG_EXTEND Then
             rMsg = "圧縮ファイルの定義名に、Extendは利用できません."
             CmbZipNm.Focus()
-        ElseIf basComm.pIn2String(TxtPassword.Text, False, "", False) = "" And CmbPassword.Text = "固定パスワード" Then
+        ElseIf basComm.pIn2String(TxtPassword.Text, False, "", False) = "" And CmbPassword.Text = pMSG_PASSWORD_固定 Then
             rMsg = "固定パスワードが未設定です."
             TxtPassword.Focus()
-        ElseIf basComm.pIn2String(TxtPassword.Text, False, "", False) = "" And CmbPassword.Text = "固定パスワード + 年月(yyyymm)" Then
+        ElseIf basComm.pIn2String(TxtPassword.Text, False, "", False) = "" And CmbPassword.Text = pMSG_PASSWORD_固定年月 Then
             rMsg = "固定パスワードが未設定です."
             TxtPassword.Focus()
         ElseIf basComm.pIn2String(TxtPathPut.Text, False, "", False) = "" And ChkPutPathCurrFile.Checked = False Then
@@ -567,7 +566,7 @@ Partial Public Class frmZipPassword
 
         Me.LstTempPath.Items.Clear()
 
-        strFromPath = basFile.pAdd_PathFile(basFile.pGetPath2Temp(), "ZipTempTemp")
+        strFromPath = basFile.pAdd_PathFile(basFile.pGetPath2Temp(), pPATH_TEMP)
         strFromPath = basFile.pAdd_PathFile(strFromPath, "*.*")
 
         ' Dir() with no argument continues the previous pattern and returns "" when no names are
@@ -596,7 +595,7 @@ Partial Public Class frmZipPassword
         Dim strFromPath As String = ""
         Dim RetCode As basComm.eRetCode = basComm.eRetCode.ok
 
-        strFromPath = basFile.pAdd_PathFile(basFile.pGetPath2Temp(), "ZipTempTemp")
+        strFromPath = basFile.pAdd_PathFile(basFile.pGetPath2Temp(), pPATH_TEMP)
 
         Dim Idx As Integer
         Dim EndIdx As Integer
@@ -675,7 +674,7 @@ Partial Public Class frmZipPassword
         LstLog.Items.Clear()
         LstLog.Visible = False
         mPrevZipNm = ""
-        CmbPassword.Text = "当日日付をパスワードにする(yyyymmdd)"
+        CmbPassword.Text = pMSG_PASSWORD_当日
         mbolClear = False
     End Sub
     '---------------------------------------------------
@@ -684,16 +683,16 @@ Partial Public Class frmZipPassword
     '作成日　：2020/08/09
     '---------------------------------------------------
     Private Sub SetComboBox()
-        ' ChkForm and FormIni compare these texts literally; keep them identical. Calling this
-        ' again adds duplicates.
-        Me.CmbPassword.Items.Add("当日日付をパスワードにする(yyyymmdd)")
-        Me.CmbPassword.Items.Add("年月をパスワードにする(yyyymm)")
-        Me.CmbPassword.Items.Add("乱数によりパスワードを作成する")
-        Me.CmbPassword.Items.Add("固定パスワード")
-        Me.CmbPassword.Items.Add("固定パスワード + 年月(yyyymm)")
-        Me.CmbPassword.Items.Add("固定パスワード + 当日(yyyymmdd)")
-        Me.CmbPassword.Items.Add("パスワードをつけない")
-        Me.CmbPassword.Text = "当日日付をパスワードにする(yyyymmdd)"
+        ' ChkForm and FormIni compare with the same constants. Calling this again adds
+        ' duplicates.
+        Me.CmbPassword.Items.Add(pMSG_PASSWORD_当日)
+        Me.CmbPassword.Items.Add(pMSG_PASSWORD_年月)
+        Me.CmbPassword.Items.Add(pMSG_PASSWORD_乱数)
+        Me.CmbPassword.Items.Add(pMSG_PASSWORD_固定)
+        Me.CmbPassword.Items.Add(pMSG_PASSWORD_固定年月)
+        Me.CmbPassword.Items.Add(pMSG_PASSWORD_固定当日)
+        Me.CmbPassword.Items.Add(pMSG_PASSWORD_なし)
+        Me.CmbPassword.Text = pMSG_PASSWORD_当日
     End Sub
     '---------------------------------------------------
     '処理概要：保存データ、圧縮ファイル定義名一覧データ取得・保存処理
@@ -715,11 +714,11 @@ Partial Public Class frmZipPassword
             StrDoing = "読込み処理(GetSaveArcFileNm)"
             CmbZipNm.Sorted = False
             CmbZipNm.Items.Clear()
-            ' These three fixed entries and their exact text are compared literally in ChkForm,
-            ' GetSaveZipFileList and CmbZipNm_SelectedValueChanged. Keep the text in step.
-            CmbZipNm.Items.Add("  ")
-            CmbZipNm.Items.Add("<新規作成:圧縮名を変更してください.>")
-            CmbZipNm.Items.Add("FreeZip")
+            ' These three fixed entries are compared with the same constants in ChkForm,
+            ' GetSaveZipFileList and CmbZipNm_SelectedValueChanged.
+            CmbZipNm.Items.Add(pMSG_NO)
+            CmbZipNm.Items.Add(pMSG_NEW)
+            CmbZipNm.Items.Add(pMSG_FREE)
 
             If System.IO.File.Exists(strDefineNmFile) = False Then
                 '新規作成
@@ -818,15 +817,15 @@ Partial Public Class frmZipPassword
 
         mReadRun = True
 
-        If basComm.pIn2String(CmbZipNm.Text, False, "", False) = "  " Then
+        If basComm.pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NO Then
             Exit Sub
-        ElseIf basComm.pIn2String(CmbZipNm.Text, False, "", False) = "<新規作成:圧縮名を変更してください.>" Then
+        ElseIf basComm.pIn2String(CmbZipNm.Text, False, "", False) = pMSG_NEW Then
             Exit Sub
         End If
 
         '定義ファイルパスフル
         '定義内容保存用の ファイルリスト名
-        strDefineNmFile = basFile.pAdd_PathFile(strDirectory, "ArcFile.lst")
+        strDefineNmFile = basFile.pAdd_PathFile(strDirectory, pFILE_ARCFILELIST)
         If bolGet = basComm.eGetSave.eGet Then
             StrDoing = "圧縮設定:読込み処理"
             LstFile.Items.Clear()
