@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports valroNex
 
-''' <summary>The definition list's jobs (L1 to L6) and the rules of frmList they rest on.</summary>
+''' <summary>The definition list (frmList) and the rules it rests on.</summary>
 <Collection("forms")>
 Public Class ListTests
     Implements IDisposable
@@ -104,7 +104,7 @@ Public Class ListTests
     End Function
 
     <Fact>
-    Public Sub L1_GridShowsEveryDefinition()
+    Public Sub GridShowsEveryDefinition()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "pw1", Harness.Desktop}, {"Beta", basvalroNex.pMSG_PASSWORD_年月, "", ""})
         Dim f = OpenList()
         Assert.Equal({"Alpha", "Beta", "FreeZip"}, f.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(cName).Value)).ToArray())
@@ -114,7 +114,7 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub L2_EditedRowIsSavedByUpDate()
+    Public Sub EditedRowIsSavedByUpDate()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "pw1", Harness.Desktop})
         Dim f = OpenList()
         DoubleClick(f, "Alpha", cTextMake)
@@ -130,7 +130,7 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub L3_ReadAndCloseAskWhenChangedAndReplaceIsKept()
+    Public Sub ReadAndCloseAskWhenChangedAndReplaceIsKept()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_年月, "", ""})
         Dim f = OpenList()
         Cell(f, "Alpha", cGroup).Value = "X"
@@ -149,7 +149,7 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub L4_ExportWritesEveryDefinitionToDesktop()
+    Public Sub ExportWritesEveryDefinitionToDesktop()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "pw1", Harness.Desktop}, {"Gamma", basvalroNex.pMSG_PASSWORD_年月, "", ""})
         ' A settings file without a key (TXT_GROUP) is exported whole, the missing key empty.
         Dim strGamma = Path.Combine(Harness.AppDir, "Setting", "Gamma", "ArcSetting.ini")
@@ -168,7 +168,7 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub L5_ImportFromCmdListReloadsMainWindowNames()
+    Public Sub ImportFromCmdListReloadsMainWindowNames()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "pw3", Harness.Desktop})
         Dim strFile = ExportAndReset()
         Dim frm = Harness.OpenMain()
@@ -198,7 +198,7 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub L6_FolderSettingOpensSettingFolder()
+    Public Sub FolderSettingOpensSettingFolder()
         Dim f = OpenList()
         f.CmdFolderSetting.PerformClick()
         f.Close()

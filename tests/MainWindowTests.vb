@@ -1,6 +1,6 @@
 Imports valroNex
 
-''' <summary>The main window's jobs (M1 to M10), each through its buttons and handlers.</summary>
+''' <summary>The main window, each part through its buttons and handlers.</summary>
 <Collection("forms")>
 Public Class MainWindowTests
 
@@ -9,7 +9,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub M1_SavedDefinitionLoadsBackWithItsFiles()
+    Public Sub SavedDefinitionLoadsBackWithItsFiles()
         Dim files = Harness.MakeFiles("a.txt")
         Dim frm = Harness.OpenMain()
         frm.LstFile.Items.Add(files(0))
@@ -35,9 +35,9 @@ Public Class MainWindowTests
         Return items.OrderBy(Function(s) s, StringComparer.Ordinal).ToArray()
     End Function
 
-    ''' <summary>M2: CmdZip packs the listed file, folder and hint file with the rule's password, writes the note and both logs.</summary>
+    ''' <summary>CmdZip packs the listed file, folder and hint file with the rule's password, writes the note and both logs.</summary>
     <Fact>
-    Public Sub M2_CmdZipMakesArchiveNoteAndLogs()
+    Public Sub CmdZipMakesArchiveNoteAndLogs()
         Dim files = Harness.MakeFiles("a.txt", "d/b.txt")
         Dim frm = Harness.OpenMain()
         frm.CmbZipNm.Text = "Sales"
@@ -64,9 +64,9 @@ Public Class MainWindowTests
         frm.Close()
     End Sub
 
-    ''' <summary>M3: files dropped on LstFile (no duplicates), one deleted, the folder of an entry opened, the list cleared.</summary>
+    ''' <summary>Files dropped on LstFile (no duplicates), one deleted, the folder of an entry opened, the list cleared.</summary>
     <Fact>
-    Public Sub M3_FileListDropDeleteOpenFolderClear()
+    Public Sub FileListDropDeleteOpenFolderClear()
         Dim files = Harness.MakeFiles("a.txt", "b.txt", "d/c.txt")
         Dim strDir = Path.GetDirectoryName(files(2))
         Dim frm = Harness.OpenMain()
@@ -90,9 +90,9 @@ Public Class MainWindowTests
         frm.Close()
     End Sub
 
-    ''' <summary>M4: CmdDel removes a definition, its folder, its Send To entry and its name; FreeZip and the placeholder are refused.</summary>
+    ''' <summary>CmdDel removes a definition, its folder, its Send To entry and its name; FreeZip and the placeholder are refused.</summary>
     <Fact>
-    Public Sub M4_DeleteDefinitionWithFolderAndSendTo()
+    Public Sub DeleteDefinitionWithFolderAndSendTo()
         Dim frm = Harness.OpenMain()
         Harness.SaveDefinition(frm, "Sales", basvalroNex.pMSG_PASSWORD_固定, "s3cret", Harness.Desktop)
         frm.CmdSendToArc.PerformClick()
@@ -115,9 +115,9 @@ Public Class MainWindowTests
         frm.Close()
     End Sub
 
-    ''' <summary>M5: Send To entries per definition and for 探して圧縮 are made and removed, the captions follow; the old entry goes at load.</summary>
+    ''' <summary>Send To entries per definition and for 探して圧縮 are made and removed, the captions follow; the old entry goes at load.</summary>
     <Fact>
-    Public Sub M5_SendToEntriesMadeAndRemoved()
+    Public Sub SendToEntriesMadeAndRemoved()
         File.WriteAllText(Path.Combine(Harness.SendTo, "valroNex.lnk"), "old")
         Dim frm = Harness.OpenMain()
         Assert.False(File.Exists(Path.Combine(Harness.SendTo, "valroNex.lnk")))
@@ -142,9 +142,9 @@ Public Class MainWindowTests
         frm.Close()
     End Sub
 
-    ''' <summary>M6: a dropped folder of .csv files is zipped one archive per file into Desktop\一括, matched by name or FreeZip, with the log.</summary>
+    ''' <summary>A dropped folder of .csv files is zipped one archive per file into Desktop\一括, matched by name or FreeZip, with the log.</summary>
     <Fact>
-    Public Sub M6_BatchZipsEachFileByMatchingDefinition()
+    Public Sub BatchZipsEachFileByMatchingDefinition()
         Dim files = Harness.MakeFiles("Q1_SALES.csv", "other.csv", "skip.txt")
         Dim frm = Harness.OpenMain()
         Harness.SaveDefinition(frm, "Sales", basvalroNex.pMSG_PASSWORD_固定, "s3cret", Harness.Desktop)
@@ -166,9 +166,9 @@ Public Class MainWindowTests
         frm.Close()
     End Sub
 
-    ''' <summary>M7: CmdReadMe makes the Shift-JIS PasswordComment.txt template beside the program once and never overwrites it.</summary>
+    ''' <summary>CmdReadMe makes the Shift-JIS PasswordComment.txt template beside the program once and never overwrites it.</summary>
     <Fact>
-    Public Sub M7_ReadMeMakesCommentTemplateOnce()
+    Public Sub ReadMeMakesCommentTemplateOnce()
         Dim strFile = Path.Combine(Harness.AppDir, "PasswordComment.txt")
         Dim sjis = Text.Encoding.GetEncoding("Shift-JIS")
         Dim frm = Harness.OpenMain()
@@ -180,9 +180,9 @@ Public Class MainWindowTests
         frm.Close()
     End Sub
 
-    ''' <summary>M8: the folder and path buttons, the password view, the 定義情報 preset (its button is hidden: Click raised).</summary>
+    ''' <summary>The folder and path buttons, the password view, the 定義情報 preset (its button is hidden: Click raised).</summary>
     <Fact>
-    Public Sub M8_FolderAndPathButtons()
+    Public Sub FolderAndPathButtons()
         Dim frm = Harness.OpenMain()
         frm.CmdPathDeskTop.PerformClick()
         Assert.Equal(Harness.Desktop, frm.TxtPathPut.Text)
@@ -209,17 +209,17 @@ Public Class MainWindowTests
         frm.Close()
     End Sub
 
-    ''' <summary>M9: the Windows 11 registry button stays hidden off Windows 11 (here, under Mono).</summary>
+    ''' <summary>The Windows 11 registry button stays hidden off Windows 11 (here, under Mono).</summary>
     <Fact>
-    Public Sub M9_Win11ButtonHiddenHere()
+    Public Sub Win11ButtonHiddenHere()
         Dim frm = Harness.OpenMain()
         Assert.False(frm.cmdWin11Reg.Visible)
         frm.Close()
     End Sub
 
-    ''' <summary>M10: closing saves position, names, extensions and the chosen definition's file list; a new window shows them.</summary>
+    ''' <summary>Closing saves position, names, extensions and the chosen definition's file list; a new window shows them.</summary>
     <Fact>
-    Public Sub M10_ClosingKeepsStateForNextStart()
+    Public Sub ClosingKeepsStateForNextStart()
         Dim files = Harness.MakeFiles("a.txt", "b.txt")
         Dim frm = Harness.OpenMain()
         Harness.SaveDefinition(frm, "Sales", basvalroNex.pMSG_PASSWORD_固定, "s3cret", Harness.Desktop)

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports valroNex
 
-''' <summary>The drop panel (W1 to W3) and the Excel panel (X1 to X4), opened from the main window's buttons.</summary>
+''' <summary>The drop panel and the Excel panel, opened from the main window's buttons.</summary>
 <Collection("forms")>
 Public Class PanelTests
     Implements IDisposable
@@ -71,9 +71,9 @@ Public Class PanelTests
         Return If(File.Exists(mExcelLog), File.ReadAllText(mExcelLog, Text.Encoding.GetEncoding("shift_jis")), Nothing)
     End Function
 
-    ' W1: every definition is listed; a chosen group filters the grid and is shown again at the next opening.
+    ' Every definition is listed; a chosen group filters the grid and is shown again at the next opening.
     <Fact>
-    Public Sub W1_GroupChoiceFiltersAndIsKept()
+    Public Sub GroupChoiceFiltersAndIsKept()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "a1", "G1"}, {"Beta", basvalroNex.pMSG_PASSWORD_固定, "b1", "G2"})
         Dim panel = OpenPanel(Of frmWallPaper)()
         Assert.Equal({"Alpha", "Beta", "FreeZip"}, Names(panel.objGrid).OrderBy(Function(n) n))
@@ -86,9 +86,9 @@ Public Class PanelTests
         Assert.Equal({"Beta"}, Names(panel2.objGrid))
     End Sub
 
-    ' W2: files dropped on a row are zipped with that row's definition and its password.
+    ' Files dropped on a row are zipped with that row's definition and its password.
     <Fact>
-    Public Sub W2_DropOnRowZipsWithThatDefinition()
+    Public Sub DropOnRowZipsWithThatDefinition()
         Define({"Other", basvalroNex.pMSG_PASSWORD_固定, "zz1", ""}, {"Sales", basvalroNex.pMSG_PASSWORD_固定, "pw9", ""})
         Dim files = Harness.MakeFiles("a.txt", "b.txt")
         Dim panel = OpenPanel(Of frmWallPaper)()
@@ -102,9 +102,9 @@ Public Class PanelTests
         Assert.Empty(panel.LstFile.Items)
     End Sub
 
-    ' W3: CmdMin hides to the tray, a tray click shows; CmdBase shows the main window; CmdClose (Yes) closes panel and main window.
+    ' CmdMin hides to the tray, a tray click shows; CmdBase shows the main window; CmdClose (Yes) closes panel and main window.
     <Fact>
-    Public Sub W3_TrayBaseAndClose()
+    Public Sub TrayBaseAndClose()
         Define({"Alpha", basvalroNex.pMSG_PASSWORD_固定, "a1", ""})
         Dim panel = OpenPanel(Of frmWallPaper)()
         Assert.False(mMain.Visible)
@@ -125,7 +125,7 @@ Public Class PanelTests
         Assert.True(mMain.IsDisposed)
     End Sub
 
-    ' W1/X1 rule: the group filter on both panels: a group, the empty group, <全て>.
+    ' The group filter on both panels: a group, the empty group, <全て>.
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
@@ -142,9 +142,9 @@ Public Class PanelTests
         Next
     End Sub
 
-    ' X1: the Excel panel lists the definitions of the chosen group with their passwords.
+    ' The Excel panel lists the definitions of the chosen group with their passwords.
     <Fact>
-    Public Sub X1_DefinitionsWithPasswordsByGroup()
+    Public Sub DefinitionsWithPasswordsByGroup()
         Define({"Book", basvalroNex.pMSG_PASSWORD_固定, "bk7", "G1"}, {"Memo", basvalroNex.pMSG_PASSWORD_固定, "mm3", "G2"})
         Dim panel = OpenPanel(Of frmExcel)()
         panel.CmbZipGroup.SelectedItem = "G2"
@@ -152,9 +152,9 @@ Public Class PanelTests
         Assert.Equal("mm3", panel.objGrid.Item(1, 0).Value)
     End Sub
 
-    ' X1 rule: the password column per password rule (@@日付@@, @@年月@@, fixed, none, others empty).
+    ' The password column per password rule (@@日付@@, @@年月@@, fixed, none, others empty).
     <Fact>
-    Public Sub X1_PasswordColumnPerRule()
+    Public Sub PasswordColumnPerRule()
         Dim cases = {({"D", basvalroNex.pMSG_PASSWORD_当日, "", "@@日付@@"}), ({"M", basvalroNex.pMSG_PASSWORD_年月, "", "@@年月@@"}),
                      ({"F", basvalroNex.pMSG_PASSWORD_固定, "fx1", "fx1"}), ({"N", basvalroNex.pMSG_PASSWORD_なし, "", ""}),
                      ({"R", basvalroNex.pMSG_PASSWORD_乱数, "", ""}), ({"FM", basvalroNex.pMSG_PASSWORD_固定年月, "fm1", ""})}
@@ -167,9 +167,9 @@ Public Class PanelTests
         Assert.Equal("@@日付@@", panel.objGrid.Item(1, RowOf(panel.objGrid, "D")).Value)
     End Sub
 
-    ' X2: a workbook dropped on a row opens (no log); with ChkSetPassword it is saved and logged with definition and password.
+    ' A workbook dropped on a row opens (no log); with ChkSetPassword it is saved and logged with definition and password.
     <Fact>
-    Public Sub X2_DropSetsPasswordAndLogs()
+    Public Sub DropSetsPasswordAndLogs()
         Define({"Other", basvalroNex.pMSG_PASSWORD_固定, "zz1", ""}, {"Book", basvalroNex.pMSG_PASSWORD_固定, "xpw", ""})
         Dim files = Harness.MakeFiles("sheet.xlsx")
         File.SetLastWriteTime(files(0), New Date(2001, 1, 1))
@@ -190,9 +190,9 @@ Public Class PanelTests
         Assert.Contains("File:sheet.xlsx", strLog)
     End Sub
 
-    ' X2 rule: several files and a non-Excel file are refused in the status line, nothing saved or logged.
+    ' Several files and a non-Excel file are refused in the status line, nothing saved or logged.
     <Fact>
-    Public Sub X2_RefusesSeveralFilesAndNonExcel()
+    Public Sub RefusesSeveralFilesAndNonExcel()
         Define({"Book", basvalroNex.pMSG_PASSWORD_固定, "xpw", ""})
         Dim files = Harness.MakeFiles("a.xlsx", "b.xls", "c.txt")
         Dim panel = OpenPanel(Of frmExcel)()
@@ -205,7 +205,7 @@ Public Class PanelTests
         Assert.False(File.Exists(mExcelLog))
     End Sub
 
-    ' W2/X2 rule: a drop outside any row (on the header) zips nothing, logs nothing, and leaves no files behind.
+    ' A drop outside any row (on the header) zips nothing, logs nothing, and leaves no files behind.
     <Fact>
     Public Sub DropOutsideAnyRow_DoesNothing()
         Define({"Book", basvalroNex.pMSG_PASSWORD_固定, "xpw", ""})
@@ -225,9 +225,9 @@ Public Class PanelTests
         Assert.Equal("", excel.lblStatuMessage.Text)
     End Sub
 
-    ' X3: entering a row shows its password, and with ChkClipBord puts it on the clipboard.
+    ' Entering a row shows its password, and with ChkClipBord puts it on the clipboard.
     <Fact>
-    Public Sub X3_RowEnterShowsAndCopiesPassword()
+    Public Sub RowEnterShowsAndCopiesPassword()
         Define({"Book", basvalroNex.pMSG_PASSWORD_固定, "bk7", ""}, {"Memo", basvalroNex.pMSG_PASSWORD_固定, "mm3", ""})
         Dim panel = OpenPanel(Of frmExcel)()
         panel.ChkClipBord.Checked = True
@@ -238,9 +238,9 @@ Public Class PanelTests
         Assert.Equal("mm3", Clipboard.GetText())
     End Sub
 
-    ' X4: CmdLog opens the log in notepad, CmdLogDel deletes it after Yes only; CmdMin, tray, CmdBase and CmdClose as in W3.
+    ' CmdLog opens the log in notepad, CmdLogDel deletes it after Yes only; CmdMin, tray, CmdBase and CmdClose as on the drop panel.
     <Fact>
-    Public Sub X4_LogButtonsTrayBaseAndClose()
+    Public Sub LogButtonsTrayBaseAndClose()
         Define({"Book", basvalroNex.pMSG_PASSWORD_固定, "bk7", ""})
         File.WriteAllText(mExcelLog, "log")
         Dim panel = OpenPanel(Of frmExcel)()

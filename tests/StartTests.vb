@@ -1,6 +1,6 @@
 Imports valroNex
 
-''' <summary>The starts S1 to S6: valroNex.exe run as a process of its own with its arguments, watched through X.</summary>
+''' <summary>The starts: valroNex.exe run as a process of its own with its arguments, watched through X.</summary>
 <Collection("forms")>
 Public Class StartTests
 
@@ -8,9 +8,9 @@ Public Class StartTests
         Harness.Reset()
     End Sub
 
-    ' S1: the main window opens with its version; closing it saves the name list synced with the Setting folder.
+    ' The main window opens with its version; closing it saves the name list synced with the Setting folder.
     <Fact>
-    Public Sub S1_NoArgumentOpensMainWindowWithNamesSyncedToSettingFolder()
+    Public Sub NoArgumentOpensMainWindowWithNamesSyncedToSettingFolder()
         Dim frm = Harness.OpenMain()
         Harness.SaveDefinition(frm, "Sales", basvalroNex.pMSG_PASSWORD_固定, "s3cret", Harness.Desktop)
         Harness.SaveDefinition(frm, "Extra", basvalroNex.pMSG_PASSWORD_固定, "x", Harness.Desktop)
@@ -34,9 +34,9 @@ Public Class StartTests
         Assert.DoesNotContain("Ghost", strNames)
     End Sub
 
-    ' S2: /P:<definition> zips every file into one archive with its password, logs and exits.
+    ' /P:<definition> zips every file into one archive with its password, logs and exits.
     <Fact>
-    Public Sub S2_SendToDefinitionZipsLogsAndExits()
+    Public Sub SendToDefinitionZipsLogsAndExits()
         Dim strOut = NewFolder()
         Dim frm = Harness.OpenMain()
         Harness.SaveDefinition(frm, "Sales", basvalroNex.pMSG_PASSWORD_固定, "s3cret", strOut)
@@ -53,9 +53,9 @@ Public Class StartTests
         Assert.Equal(0, intExit.Value)
     End Sub
 
-    ' S3: /P:探して圧縮 takes the definition named in the first file's name (not in FreeZip's saved list); without /P it is FreeZip.
+    ' /P:探して圧縮 takes the definition named in the first file's name (not in FreeZip's saved list); without /P it is FreeZip.
     <Fact>
-    Public Sub S3_SearchPicksDefinitionFromFirstFileNameElseFreeZip()
+    Public Sub SearchPicksDefinitionFromFirstFileNameElseFreeZip()
         Dim strSales = NewFolder()
         Dim strFree = NewFolder()
         Dim files = Harness.MakeFiles("月報_ＳＡＬＥＳ.txt", "b.txt")
@@ -76,14 +76,14 @@ Public Class StartTests
         Assert.True(intExit.HasValue And intExitFree.HasValue, "valroNex did not end by itself")
     End Sub
 
-    ' S3 rules: the definition's own case and width, "@" names skipped, the last matching item wins, only the first file counts.
+    ' The definition's own case and width, "@" names skipped, the last matching item wins, only the first file counts.
     <Theory>
     <InlineData("sales_2024.txt", "Sales")>
     <InlineData("repo_x.txt", "ＲＥＰＯ")>
     <InlineData("@memo.txt", "FreeZip")>
     <InlineData("keiri.txt", "ri")>
     <InlineData("other.txt|keiri.txt", "FreeZip")>
-    Public Sub S3_SearchNameMatchingRules(strFiles As String, strExpected As String)
+    Public Sub SearchNameMatchingRules(strFiles As String, strExpected As String)
         Dim names = {"FreeZip", "Sales", "ＲＥＰＯ", "@memo", "keiri", "ri"}
         Dim dirs = names.ToDictionary(Function(n) n, Function(n) NewFolder())
         Dim frm = Harness.OpenMain()
@@ -97,9 +97,9 @@ Public Class StartTests
         Assert.NotNull(Harness.ZipEntries(strZip, "pw" & Array.IndexOf(names, strExpected)))
     End Sub
 
-    ' S4: /LIST shows the drop panel (no title, its buttons, no Excel check box).
+    ' /LIST shows the drop panel (no title, its buttons, no Excel check box).
     <Fact>
-    Public Sub S4_ListShowsDropPanel()
+    Public Sub ListShowsDropPanel()
         Using p = StartApp("/LIST")
             Try
                 Dim strPanel = WaitWindow(p, Function(b) Title(b) = "" AndAlso {"""最小化""", """終わる""", """←"""}.All(Function(s) b.Contains(s)))
@@ -111,9 +111,9 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' S5: /EXCEL shows the Excel panel.
+    ' /EXCEL shows the Excel panel.
     <Fact>
-    Public Sub S5_ExcelShowsExcelPanel()
+    Public Sub ExcelShowsExcelPanel()
         Using p = StartApp("/EXCEL")
             Try
                 Assert.NotNull(WaitWindow(p, Function(b) Title(b) = "Excel Open" AndAlso b.Contains("""Excelパスワードセット""")))
@@ -123,9 +123,9 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' S6: on host TOA a 確認 box is shown, and answering it ends the program before the main window gets its version.
+    ' On host TOA a 確認 box is shown, and answering it ends the program before the main window gets its version.
     <Fact>
-    Public Sub S6_DomainToaShowsMessageAndEnds()
+    Public Sub DomainToaShowsMessageAndEnds()
         Dim strAuth = Path.Combine(Path.GetTempPath(), "xauth-wild")
         Dim strScript = "xauth nlist | sed 's/^..../ffff/' | xauth -f '" & strAuth & "' nmerge - && hostname TOA && XAUTHORITY='" & strAuth & "' exec mono '" & Path.Combine(Harness.AppDir, "valroNex.exe") & "'"
         Dim bolVer = False
